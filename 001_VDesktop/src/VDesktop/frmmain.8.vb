@@ -1,0 +1,337 @@
+Imports System.Threading
+Imports Microsoft.Win32
+Imports System.ServiceProcess
+Imports System.IO
+Imports System.Reflection
+Imports AppGlobals
+
+Namespace VDesktop
+Partial Public Class frmmain
+    Inherits System.Windows.Forms.Form
+
+    Private Sub CloseEnterKeyAndShowAbout(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnabout.Click
+        If Application.OpenForms.OfType(Of frmenterkey).Any Then
+            frmenterkey.Close()
+        End If
+        frmAbout.Show()
+        ChangeTheme(frmAbout, Me)
+    End Sub
+
+    Private Sub OnMeasureVideoItem(ByVal sender As Object, ByVal e As System.Windows.Forms.MeasureItemEventArgs)
+        ' 110 fits the 100-pixel thumbnail with a 5-pixel margin above and below.
+        e.ItemHeight = 110
+    End Sub
+
+    Private Sub OnDrawVideoItem(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DrawItemEventArgs)
+        Dim TITLE As VideoItem
+        Dim fontForeB As System.Drawing.Brush
+        Dim totallocaltitle As Single
+        Dim titlestartdrawing As Single
+        Dim titlestartdrawingleft As Single
+        Dim titleheight As Single
+        If e.Index >= 0 Then
+            TITLE = CType(TryCast(sender, ListBox).Items.Item(e.Index), VideoItem)
+            If TITLE.Picture IsNot Nothing Then
+                e.DrawBackground()
+
+                ' Scales the thumbnail to 100 pixels high, keeping its aspect ratio: a 200x150
+                ' picture draws 133x100.
+                Dim ScaleToHeight As Single = 100.0F / TITLE.Picture.Height
+                Dim rect As New RectangleF(0, 0, TITLE.Picture.Width, TITLE.Picture.Height)
+
+                Dim wid As Single = ScaleToHeight * TITLE.Picture.Width
+                Dim dest As New RectangleF(e.Bounds.Left + 5, e.Bounds.Top + 5, wid, 100)
+                e.Graphics.DrawImage(TITLE.Picture, dest, rect, GraphicsUnit.Pixel)
+
+                If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
+                    fontForeB = SystemBrushes.HighlightText
+                Else
+                    fontForeB = New SolidBrush(e.ForeColor)
+                End If
+
+                totallocaltitle = e.Bounds.Left
+                titlestartdrawing = e.Bounds.Top + 5
+                titlestartdrawingleft = e.Bounds.Right - 5 - totallocaltitle
+                titleheight = e.Bounds.Bottom - 5 - titlestartdrawing
+                ' The text always starts at x = 200, to the right of the thumbnail.
+                Dim textrect As New RectangleF(200, titlestartdrawing + 10, titlestartdrawingleft, titleheight)
+
+                e.Graphics.TextRenderingHint = System.Drawing.Text.TextRenderingHint.AntiAliasGridFit
+
+                Dim strrr As String = TITLE.Name + vbLf + TITLE.typefile
+                e.Graphics.DrawString(strrr, New Font(CustomFont.Font, 10), fontForeB, textrect)
+                e.DrawFocusRectangle()
+            End If
+        End If
+    End Sub
+
+    Private Sub ShowDragDropTooltip(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        If Not tooltipPanelAddNew.Visible Then
+            lblmessageAddnew.Text = CStr(Translations("tooltiplocalvideodragdrop"))
+            lblmessageAddnew.Visible = True
+            tooltipPanelAddNew.BringToFront()
+        End If
+    End Sub
+
+    Private Sub HideAddNewTooltip(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        tooltipPanelAddNew.Visible = False
+    End Sub
+
+    Private Sub PositionAtBottomRight()
+        Dim x As Long
+        Dim ys As Long
+        ' Places the form 2 pixels inside the working area, which leaves out the taskbar.
+        x = My.Computer.Screen.WorkingArea.Right - 2 - Me.Width
+        ys = My.Computer.Screen.WorkingArea.Bottom - 2 - Me.Height
+        Me.Location = New System.Drawing.Point(x, ys)
+    End Sub
+
+    Private Sub SaveWindowLayout()
+        Dim ismax As Boolean
+        ' Only the first call records the compact layout; later calls would otherwise overwrite it
+        ' with the full-height values that RestoreWindowLayout reads back.
+        If Not RegistryStartup.ContainsKey("Me.height") Then
+            RegistryStartup.Add("Me.height", Me.Height)
+            RegistryStartup.Add("Me.width", Me.Width)
+            RegistryStartup.Add("GroupPlayList.top", GroupPlayList.Top)
+            RegistryStartup.Add("GroupPlayList.left", GroupPlayList.Left)
+            RegistryStartup.Add("GroupPlayList.height", GroupPlayList.Height)
+            RegistryStartup.Add("GroupPlayList.width", GroupPlayList.Width)
+            RegistryStartup.Add("ListBox1.width", ListBox1.Width)
+            RegistryStartup.Add("ListBox1.height", ListBox1.Height)
+            RegistryStartup.Add("PTrackBar.top", PTrackBar.Top)
+            RegistryStartup.Add("lblline.top", lblline.Top)
+            RegistryStartup.Add("lblresolution.top", lblresolution.Top)
+            RegistryStartup.Add("GroupControlBox.left", GroupControlBox.Left)
+        End If
+
+        ' Hides the form during the resize so the changes are not shown one by one, and shows it
+        ' again only if it was visible before.
+        If Me.Visible Then
+            Me.Visible = False
+            ismax = True
+        End If
+        Me.SuspendLayout()
+
+        ShowPlayListPanel(Nothing, Nothing)
+
+        Me.Height = Screen.PrimaryScreen.WorkingArea.Height
+        Me.Width = GroupPlayList.Width
+        GroupPlayList.Top = 0
+        GroupPlayList.Left = 0
+        GroupPlayList.Height = Me.Height
+
+        ' Leaves 100 pixels below the list for the track bar and labels placed below.
+        ListBox1.Height = Me.Height - 100
+        PTrackBar.Top = GroupPlayList.Height - 50
+        lblline.Top = PTrackBar.Top - 20
+        lblresolution.Top = PTrackBar.Top - 14
+        GroupControlBox.Left = GroupPlayList.Width - GroupControlBox.Width
+        GroupControlBox.BringToFront()
+        ' RestoreWindowLayout and OnHideClick read this flag to tell that the full-height layout
+        ' is active.
+        _isHighPriority = True
+        Me.ResumeLayout()
+        If ismax Then
+            Me.Visible = True
+        End If
+    End Sub
+
+    Private Sub RestoreWindowLayout(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblMaximum.Click
+        ' Acts as a toggle: restore the saved compact layout if the full-height one is active,
+        ' otherwise switch to full height.
+        If _isHighPriority Then
+            DetectMouseTimer.Stop()
+            If RegistryStartup.ContainsKey("Me.height") Then
+                Me.Visible = False
+                Me.SuspendLayout()
+                Me.Height = CInt(RegistryStartup("Me.height"))
+                Me.Width = CInt(RegistryStartup("Me.width"))
+                GroupPlayList.Top = CInt(RegistryStartup("GroupPlayList.top"))
+                GroupPlayList.Left = CInt(RegistryStartup("GroupPlayList.left"))
+                GroupPlayList.Height = CInt(RegistryStartup("GroupPlayList.height"))
+                ListBox1.Height = CInt(RegistryStartup("ListBox1.height"))
+
+                PTrackBar.Top = CInt(RegistryStartup("PTrackBar.top"))
+                lblline.Top = CInt(RegistryStartup("lblline.top"))
+                lblresolution.Top = CInt(RegistryStartup("lblresolution.top"))
+                GroupControlBox.Left = CInt(RegistryStartup("GroupControlBox.left"))
+                GroupControlBox.BringToFront()
+                _isHighPriority = False
+
+                ChangeTheme(Me, Nothing)
+                Me.ResumeLayout()
+                Me.Visible = True
+                DetectMouseTimer.Stop()
+            End If
+        Else
+            SaveWindowLayout()
+            PositionAtBottomRight()
+            DetectMouseTimer.Start()
+        End If
+    End Sub
+
+    Private Sub OnMouseHoverTick(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim pt As Point
+        pt = Me.PointToClient(MousePosition)
+        ' Continues only while the cursor is inside the form's client area.
+        If pt.X < Size.Width Then
+            pt = Me.PointToClient(MousePosition)
+            If pt.X > -1 Then
+                pt = Me.PointToClient(MousePosition)
+                If pt.Y < Size.Height Then
+                    pt = Me.PointToClient(MousePosition)
+                    If pt.Y > -1 Then
+                        _hoverTicks += 1
+                        ' The file list is checked only every fifth tick, and the counter resets
+                        ' so the Short never overflows.
+                        If _hoverTicks >= 5 Then
+                            _hoverTicks = 0
+                            If HasFileListChanged() Then
+                                ' Skips the refresh while the cleanup thread is still running.
+                                If CleanupThread IsNot Nothing Then
+                                    If CleanupThread.IsAlive Then
+                                        Exit Sub
+                                    End If
+                                End If
+                                RefreshVideoList()
+                            End If
+                        End If
+
+                        ' EndUpdate runs only at opacity 100, which is set only right after
+                        ' BeginUpdate below, so each BeginUpdate is matched once.
+                        If HotKeyRegistrar.GetOpacity() = 100 Then
+                            HotKeyRegistrar.SetOpacity(255, False)
+                            ListBox1.EndUpdate()
+                        End If
+                        Exit Sub
+                    End If
+                End If
+            End If
+        End If
+
+        If Me.Visible And HotKeyRegistrar.GetOpacity() = 255 Then
+            ListBox1.BeginUpdate()
+            HotKeyRegistrar.SetOpacity(100, False)
+        End If
+    End Sub
+
+    Private Sub OnHideClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Me.Hide()
+        If Not _isHighPriority Then
+            SaveWindowLayout()
+            PositionAtBottomRight()
+        End If
+        ' RunWorkerAsync throws if the worker is already busy, so it starts only when the player
+        ' form is open and the worker is idle.
+        If Not Application.OpenForms.OfType(Of MediaDesktop).Any OrElse VideoPlayer.BackgroundWorker1.IsBusy Then
+            Exit Sub
+        End If
+        VideoPlayer.BackgroundWorker1.RunWorkerAsync()
+    End Sub
+
+    Private Sub OnExitClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Me.Close()
+    End Sub
+
+    Private Sub OnFormLoad(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        ' An "autostart" launch starts hidden in the docked layout; the tag is cleared so this
+        ' happens once.
+        If Me.Tag = "autostart" Then
+            Me.Visible = False
+            SaveWindowLayout()
+            PositionAtBottomRight()
+            Me.Tag = ""
+        End If
+    End Sub
+
+    Private Sub ToggleServiceInstall(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblhighpriority.Click
+        ' Blocks a second click while the helper runs, since the wait below can take up to 15
+        ' seconds.
+        If _installInProgress Then
+            Exit Sub
+        End If
+        _installInProgress = True
+        Try
+            Dim patharguments As String = Path.GetDirectoryName(Assembly.GetExecutingAssembly.CodeBase).Substring(6) & "\vdesktopservice.exe"
+            Dim info As New ProcessStartInfo(patharguments)
+
+            info.WindowStyle = ProcessWindowStyle.Hidden
+            ' The "runas" verb only raises the UAC prompt through the shell, so UseShellExecute
+            ' must stay True.
+            info.UseShellExecute = True
+
+            Dim install As Boolean
+            info.Verb = "runas"
+            ' The label text starts with spaces, so "Remove" is found past index 0; the test
+            ' depends on that padding.
+            If lblhighpriority.Text.IndexOf("Remove") > 0 Then
+                ShowStatusMessage("removing service...", 200, Me)
+                info.Arguments = "/u"
+                install = False
+            Else
+                ShowStatusMessage("installing service...", 200, Me)
+                info.Arguments = "/i"
+                install = True
+            End If
+            ' If the UAC prompt is refused, Start throws, and the outer Catch shows the message.
+            Dim p As System.Diagnostics.Process = System.Diagnostics.Process.Start(info)
+            p.WaitForExit(15000)
+            ' Kill throws once the process has already exited, so that error is ignored.
+            Try
+                p.Kill()
+            Catch ex As Exception
+            End Try
+
+            ' Success is judged by whether the service now exists, not by the helper's exit code.
+            If install Then
+                If IsServiceInstalled() Then
+                    lblhighpriority.Text = "       Remove high priority"
+                    ' Passing False means no error when the autorun value is already absent.
+                    _autoRunKey.DeleteValue("VDesktop", False)
+                Else
+                    lblhighpriority.Text = "       Set high priority"
+                    ShowErrorMessage("Install failed. please try agian", Me)
+                End If
+            Else
+                If IsServiceInstalled() Then
+                    lblhighpriority.Text = "       Remove high priority"
+                    ShowErrorMessage("Remove failed. please try agian", Me)
+                Else
+                    lblhighpriority.Text = "       Set high priority"
+                    chkRun.SetChecked(False)
+                    lblpathAutoRun.Text = "Path: "
+                    lblhighpriority.Enabled = False
+                End If
+            End If
+        Catch ex As Exception
+            ShowErrorMessage(ex.Message, Me)
+        End Try
+        ' These run after both success and failure, so the busy flag is always cleared.
+        HideStatusMessage()
+        _installInProgress = False
+    End Sub
+
+    Private Function IsServiceInstalled() As Boolean
+        For Each service As ServiceController In ServiceController.GetServices()
+            ' The name must match exactly, since the comparison is case-sensitive.
+            If service.ServiceName = "vdesktopservice" Then
+                Return True
+            End If
+        Next
+        Return False
+    End Function
+
+    Private Sub OnVersionCheckTick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        ' Waits until the thread has been started and has finished, then stops the timer so the
+        ' warning shows only once.
+        If BackgroundThread IsNot Nothing AndAlso Not BackgroundThread.IsAlive Then
+            If Not IsRegisteredVersion Then
+                ShowWarningMessage("unregister version", Me)
+            End If
+            RefreshTimer.Stop()
+        End If
+    End Sub
+
+End Class
+End Namespace
