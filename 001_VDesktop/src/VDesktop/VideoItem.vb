@@ -4,6 +4,11 @@ Namespace VDesktop
     Public typefile As String
     Public Picture As Image
     Public m_filepath As String
+    Public Sub New(ByVal name As String, ByVal picture As Image, ByVal typefile As String)
+      Me.Name = name
+      Me.Picture = picture
+      Me.typefile = typefile
+    End Sub
     Public Property filepath As String
       Get
         Return Me.m_filepath

@@ -16,8 +16,8 @@ Partial Public Class frmmain
         Me.Timer1 = New System.Windows.Forms.Timer(Me._components)
         Me.BackgroundWorker1 = New System.ComponentModel.BackgroundWorker
         Me.ImageList1 = New System.Windows.Forms.ImageList(Me._components)
-        Me.DetectMouseTimer = New System.Windows.Forms.Timer(Me._components)
-        Me.RefreshTimer = New System.Windows.Forms.Timer(Me._components)
+        Me.tmrdetectposmouse = New System.Windows.Forms.Timer(Me._components)
+        Me.Timer2 = New System.Windows.Forms.Timer(Me._components)
         Me.PictureBox1 = New System.Windows.Forms.PictureBox
         Me.FormSkin1 = New FormSkin
         Me.GroupAddNew = New FlatGroupBox
@@ -105,13 +105,13 @@ Partial Public Class frmmain
         Me.ImageList1.Images.SetKeyName(2, "icons8-Mute-26.png")
         Me.ImageList1.Images.SetKeyName(3, "icons8-Audio-26.png")
         '
-        'DetectMouseTimer
+        'tmrdetectposmouse
         '
-        Me.DetectMouseTimer.Interval = 200
+        Me.tmrdetectposmouse.Interval = 200
         '
-        'RefreshTimer
+        'Timer2
         '
-        Me.RefreshTimer.Interval = 500
+        Me.Timer2.Interval = 500
         '
         'PictureBox1
         '

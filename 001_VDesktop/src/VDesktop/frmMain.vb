@@ -55,13 +55,13 @@ Partial Public Class frmmain
     ''' A RegistryKey holds an operating system handle. It is not in _components, so the Dispose
     ''' override above never closes it.
     ''' </summary>
-    Dim _autoRunKey As Microsoft.Win32.RegistryKey
+    Dim _autoRunKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Microsoft\Windows\CurrentVersion\Run")
     Dim _isLoaded As Boolean
     Dim _isDraggingIcon As Boolean
     Dim _isHoveringIcon As Boolean
     Dim ShowTrayHint As Boolean
     Dim objMem As clsMemory
-    Dim _defaultThumbnail As Image
+    Dim _defaultThumbnail As Image = New Bitmap(128, 128)
     Dim CleanupThread As Threading.Thread
     Dim _isHighPriority As Boolean
     Dim HotKeyRegistrar As OpacityEffects.EncoderHost

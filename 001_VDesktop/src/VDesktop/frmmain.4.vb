@@ -111,7 +111,7 @@ Partial Public Class frmmain
         btnSetting.Text = AppState.Translations("setting")
         btnPlaylist.Text = AppState.Translations("btnplaylist")
         btnRegister.Text = AppState.Translations("btnregister")
-        chkAutoPlayVideo.Text = AppState.Translations("option1")
+        chkautoplay.Text = AppState.Translations("option1")
         chkautohide.Text = AppState.Translations("option2")
         chkRun.Text = AppState.Translations("option3")
         chkAutoStopVideo.Text = AppState.Translations("option5")
@@ -131,7 +131,7 @@ Partial Public Class frmmain
         NotifyIcon.ContextMenu = trayMenu
         chkAutoStopVidWndCover.Checked = My.Settings.AutoStopVidWhenWndCover
         chkautohide.Checked = My.Settings.AutoHideIcon
-        chkAutoPlayVideo.Checked = My.Settings.AutoPlayVideo
+        chkautoplay.Checked = My.Settings.AutoPlayVideo
         chkAutoStopVideo.Checked = My.Settings.AutoStopVideo
 
         chkShowTrackbar.Checked = My.Settings.ShowTrackbar
@@ -245,7 +245,7 @@ Partial Public Class frmmain
         btnabout.Visible = True
 
         ShowPlayListPanel(Nothing, Nothing)
-        Me.picPlay.Visible = True
+        Me.picPlayPause.Visible = True
         If Me.ListBox1.Items.Count > 0 Then
             ' The saved index is used only when it is between 0 and Count-1; otherwise the first
             ' item is selected.

@@ -26,7 +26,7 @@ Partial Public Class frmmain
             End Try
             ' The index is taken to match the item's position in the list, because
             ' RefreshVideoList added the items by enumerating the same query in order.
-            addItemListBox(index, thumb, ListBox1)
+            PictureBoxSetImageSafe(index, thumb, ListBox1)
             index += 1
         Next item
     End Sub

@@ -67,8 +67,8 @@ Partial Public Class frmmain
 
     Private Sub ShowDragDropTooltip(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If Not tooltipPanelAddNew.Visible Then
-            lblmessageAddnew.Text = CStr(Translations("tooltiplocalvideodragdrop"))
-            lblmessageAddnew.Visible = True
+            tooltipPanelAddNew.Text = CStr(Translations("tooltiplocalvideodragdrop"))
+            tooltipPanelAddNew.Visible = True
             tooltipPanelAddNew.BringToFront()
         End If
     End Sub
@@ -141,7 +141,7 @@ Partial Public Class frmmain
         ' Acts as a toggle: restore the saved compact layout if the full-height one is active,
         ' otherwise switch to full height.
         If _isHighPriority Then
-            DetectMouseTimer.Stop()
+            tmrdetectposmouse.Stop()
             If RegistryStartup.ContainsKey("Me.height") Then
                 Me.Visible = False
                 Me.SuspendLayout()
@@ -162,12 +162,12 @@ Partial Public Class frmmain
                 ChangeTheme(Me, Nothing)
                 Me.ResumeLayout()
                 Me.Visible = True
-                DetectMouseTimer.Stop()
+                tmrdetectposmouse.Stop()
             End If
         Else
             SaveWindowLayout()
             PositionAtBottomRight()
-            DetectMouseTimer.Start()
+            tmrdetectposmouse.Start()
         End If
     End Sub
 
@@ -329,7 +329,7 @@ Partial Public Class frmmain
             If Not IsRegisteredVersion Then
                 ShowWarningMessage("unregister version", Me)
             End If
-            RefreshTimer.Stop()
+            Timer2.Stop()
         End If
     End Sub
 

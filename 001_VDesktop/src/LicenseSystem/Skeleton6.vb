@@ -1,0 +1,33 @@
+' SKELETON (issues 6 and 9): shapes only.
+Namespace LicenseSystem
+    Public Class FingerPrint
+        Public Shared Function Value() As String
+            Throw New NotImplementedException()
+        End Function
+    End Class
+
+    Public Class License
+        Public ReadOnly Property IsValid As Boolean
+        Public Shared Function Parse(text As String, computerId As String) As License
+            Throw New FormatException()
+        End Function
+    End Class
+
+    Public Class ServiceInfo
+        Public Shared Function GetPathOfService(name As String, folderOnly As Boolean) As String
+            Throw New NotImplementedException()
+        End Function
+    End Class
+End Namespace
+
+Namespace VDesktop
+    Public Class Crc32
+        Public Shared Function ComputeChecksum(bytes As Byte()) As UInteger
+            Throw New NotImplementedException()
+        End Function
+    End Class
+
+    Public Class frmenterkey
+        Inherits Form
+    End Class
+End Namespace
