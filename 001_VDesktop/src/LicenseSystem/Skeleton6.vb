@@ -1,4 +1,4 @@
-' SKELETON (issues 6 and 9): shapes only.
+' SKELETON (issue 6): shapes only.
 Namespace LicenseSystem
     Public Class FingerPrint
         Public Shared Function Value() As String
@@ -10,12 +10,6 @@ Namespace LicenseSystem
         Public ReadOnly Property IsValid As Boolean
         Public Shared Function Parse(text As String, computerId As String) As License
             Throw New FormatException()
-        End Function
-    End Class
-
-    Public Class ServiceInfo
-        Public Shared Function GetPathOfService(name As String, folderOnly As Boolean) As String
-            Throw New NotImplementedException()
         End Function
     End Class
 End Namespace
