@@ -19,8 +19,8 @@ namespace MyNamespace
     public static int Main(string[] args)
     {
       // Under the Service Control Manager there is no interactive session. Run blocks until the
-      // service stops.
-      if (!Environment.UserInteractive)
+      // service stops. Mono reports no interactive session anywhere; there the host is mono-service.
+      if (!Environment.UserInteractive && (Type.GetType("Mono.Runtime") == null || Environment.GetCommandLineArgs()[0].EndsWith("mono-service.exe")))
       {
         ServiceBase.Run(new WindowsService());
         return 0;
