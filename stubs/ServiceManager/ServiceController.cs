@@ -1,7 +1,8 @@
 // Stands in for the Windows service control manager behind System.ServiceProcess.ServiceController
 // (Mono's throws NotImplementedException). The installed services are the keys under
 // HKLM\SYSTEM\CurrentControlSet\Services that ServiceInstaller writes, as the manager records them on
-// Windows; a service runs under mono-service, whose lock file <temp>/<name>.lock holds its PID.
+// Windows; a service runs under mono-service, whose lock file <temp>/<name>.lock holds its PID, and is
+// running once that process catches SIGTERM (mono-service's stop signal).
 using System.ComponentModel;
 using System.Diagnostics;
 using System.IO;
@@ -34,7 +35,7 @@ namespace System.ServiceProcess
             {
                 ImagePath();
                 if (status == null)
-                    status = Pid() != 0 ? ServiceControllerStatus.Running : ServiceControllerStatus.Stopped;
+                    status = Query();
                 return status.Value;
             }
         }
@@ -44,12 +45,14 @@ namespace System.ServiceProcess
         public void Start()
         {
             string image = ImagePath();
-            if (Pid() != 0)
+            if (Query() != ServiceControllerStatus.Stopped)
                 throw new InvalidOperationException("An instance of the service is already running.");
             var info = new ProcessStartInfo("mono-service", "\"-l:" + LockFile + "\" \"-d:" + Path.GetDirectoryName(image) + "\" \"" + image + "\"") { UseShellExecute = false };
             info.EnvironmentVariables["MONO_IOMAP"] = "all";
             using (Process host = Process.Start(info))
                 host.WaitForExit();
+            for (int wait = 0; wait < 100 && Query() != ServiceControllerStatus.Running; wait++)
+                System.Threading.Thread.Sleep(100);
             status = null;
         }
 
@@ -57,7 +60,7 @@ namespace System.ServiceProcess
         {
             ImagePath();
             int pid = Pid();
-            if (pid == 0 || kill(pid, 15) != 0)
+            if (Query() != ServiceControllerStatus.Running || kill(pid, 15) != 0)
                 throw new InvalidOperationException("Cannot stop " + ServiceName + " service on computer '.'.");
             status = null;
         }
@@ -78,6 +81,19 @@ namespace System.ServiceProcess
         {
             int pid;
             return File.Exists(LockFile) && int.TryParse(File.ReadAllText(LockFile).Trim(), out pid) && Directory.Exists("/proc/" + pid) ? pid : 0;
+        }
+
+        private ServiceControllerStatus Query()
+        {
+            try
+            {
+                string caught = File.ReadAllLines("/proc/" + Pid() + "/status").First(line => line.StartsWith("SigCgt:")).Substring(7).Trim();
+                return (Convert.ToUInt64(caught, 16) & (1UL << 14)) != 0 ? ServiceControllerStatus.Running : ServiceControllerStatus.StartPending;
+            }
+            catch (IOException)
+            {
+                return ServiceControllerStatus.Stopped;
+            }
         }
 
         [DllImport("libc")]

@@ -28,7 +28,10 @@ namespace System.Management
                     continue;
                 try
                 {
-                    processes.Add(new ManagementObject(Name(dir)));
+                    // A zombie has ended; only its exit status is left.
+                    string stat = File.ReadAllText(dir + "/stat");
+                    if (stat[stat.LastIndexOf(')') + 2] != 'Z')
+                        processes.Add(new ManagementObject(Name(dir)));
                 }
                 catch (IOException)
                 {

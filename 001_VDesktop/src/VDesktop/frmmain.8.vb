@@ -253,7 +253,7 @@ Partial Public Class frmmain
         End If
         _installInProgress = True
         Try
-            Dim patharguments As String = Path.GetDirectoryName(Assembly.GetExecutingAssembly.CodeBase).Substring(6) & "\vdesktopservice.exe"
+            Dim patharguments As String = Path.GetDirectoryName(New Uri(Assembly.GetExecutingAssembly.CodeBase).LocalPath) & "\vdesktopservice.exe"
             Dim info As New ProcessStartInfo(patharguments)
 
             info.WindowStyle = ProcessWindowStyle.Hidden
