@@ -26,6 +26,8 @@ Public Class ServiceInfoTests
         Dim isInstalled = Function() CBool(GetType(VDesktop.frmmain).GetMethod("IsServiceInstalled", flags).Invoke(form, Nothing))
         Try
             form.Show()
+            ' The licence warning of Timer2 would open a modal box while the status note pumps messages.
+            form.Timer2.Stop()
             Dim before As Boolean = isInstalled()
             Assert.Equal(before, form.lblhighpriority.Text.Contains("Remove"))
             For Each expected As Boolean In {Not before, before}

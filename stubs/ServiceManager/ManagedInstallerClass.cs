@@ -4,6 +4,7 @@
 // Before/After events, as installutil does on Windows. Arguments: [/u] [/option=value ...] path.
 using System.Collections;
 using System.ComponentModel;
+using System.IO;
 using System.Linq;
 using System.Reflection;
 
@@ -14,7 +15,7 @@ namespace System.Configuration.Install
         public static void InstallHelper(string[] args)
         {
             bool uninstall = args.Any(a => a.ToLower() == "/u" || a.ToLower() == "/uninstall");
-            string path = args.Last();
+            string path = Path.GetFullPath(args.Last().Replace('\\', Path.DirectorySeparatorChar));
             var context = new InstallContext(null, args.Where(a => a.StartsWith("/") && a.ToLower() != "/u" && a.ToLower() != "/uninstall").ToArray());
             context.Parameters["assemblypath"] = path;
             foreach (Type type in Assembly.LoadFrom(path).GetTypes())
