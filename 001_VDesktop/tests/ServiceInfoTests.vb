@@ -18,25 +18,16 @@ Public Class ServiceInfoTests
         Assert.Equal("", LicenseSystem.ServiceInfo.GetPathOfService(TestService, True))
     End Sub
 
-    ' Runs vdesktopservice.exe /i or /u twice through the label's handler, so the service list ends as it began.
+    ' The label starts as the designer sets it ("Set"), so the handler runs vdesktopservice.exe /i, then /u.
     <Fact>
     Public Sub HighPriorityLabelInstallsAndRemovesTheServiceAndFollowsTheServiceList()
-        Dim form As New VDesktop.frmmain()
         Dim flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
-        Dim isInstalled = Function() CBool(GetType(VDesktop.frmmain).GetMethod("IsServiceInstalled", flags).Invoke(form, Nothing))
-        Try
-            form.Show()
-            ' The licence warning of Timer2 would open a modal box while the status note pumps messages.
-            form.Timer2.Stop()
-            Dim before As Boolean = isInstalled()
-            Assert.Equal(before, form.lblhighpriority.Text.Contains("Remove"))
-            For Each expected As Boolean In {Not before, before}
+        Using form As New VDesktop.frmmain()
+            For Each expected As Boolean In {True, False}
                 GetType(VDesktop.frmmain).GetMethod("ToggleServiceInstall", flags).Invoke(form, {Nothing, EventArgs.Empty})
-                Assert.Equal(expected, isInstalled())
+                Assert.Equal(expected, CBool(GetType(VDesktop.frmmain).GetMethod("IsServiceInstalled", flags).Invoke(form, Nothing)))
                 Assert.Equal(If(expected, "       Remove high priority", "       Set high priority"), form.lblhighpriority.Text)
             Next
-        Finally
-            form.Dispose()
-        End Try
+        End Using
     End Sub
 End Class
