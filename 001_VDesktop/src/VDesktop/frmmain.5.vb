@@ -84,7 +84,7 @@ Partial Public Class frmmain
         My.Settings.Save()
         Try
             ' A failed save is ignored so that shutdown can continue.
-            SaveHashtable("tblData.dat", AppGlobals.AppState.myhastableVideosinSeccion)
+            SaveHashtable("tblData.dat", AppGlobals.AppState.CurrentShareData)
         Catch ex As Exception
         End Try
 
@@ -235,7 +235,7 @@ Partial Public Class frmmain
 #Disable Warning IDE1006 ' Estilos de nombres
     Public Sub Loadhashobj(filename As String, ByRef obj As Hashtable)
 #Enable Warning IDE1006 ' Estilos de nombres
-        Dim c As String = String.Concat(AppGlobals.AppState.myApplicationdataFolder, "\VDesktop\", filename)
+        Dim c As String = String.Concat(AppGlobals.AppState.DefaultDataPath, "\VDesktop\", filename)
         Dim fstream As IO.FileStream
         If IO.File.Exists(c) Then
             fstream = New IO.FileStream(c, System.IO.FileMode.Open)

@@ -144,7 +144,7 @@ Partial Public Class frmmain
 
             frmAbout.Close()
         End If
-        Select Case AppState.IsFullVersion
+        Select Case AppState.IsRegisteredVersion
             Case True
                 AppState.ShowInfo("You have activated the full version.", Me)
             Case False
@@ -163,7 +163,7 @@ Partial Public Class frmmain
         ' My.Settings keeps the choice across runs. The AppState field below carries it for the
         ' current session.
         My.Settings.Save()
-        AppState.autostopvidwhencover = chkAutoStopVidWndCover.Checked
+        AppState.AutoPauseVideo = chkAutoStopVidWndCover.Checked
     End Sub
 
     Private Sub SaveAutoPlaySetting(sender As Object)
@@ -174,7 +174,7 @@ Partial Public Class frmmain
                 My.Settings.AutoPlayVideo = True
         End Select
         My.Settings.Save()
-        AppState.autoplay = chkautoplay.Checked
+        AppState.AutoPlayVideo = chkautoplay.Checked
     End Sub
 
     Private Sub SaveAutoHideSetting(sender As Object)
@@ -185,7 +185,7 @@ Partial Public Class frmmain
                 My.Settings.AutoHideIcon = True
         End Select
         My.Settings.Save()
-        AppState.ahideicon = chkautohide.Checked
+        AppState.AutoHideIcon = chkautohide.Checked
     End Sub
 
     Private Sub SaveAutoStopVideoSetting(sender As Object)
@@ -203,7 +203,7 @@ Partial Public Class frmmain
         ' While the high-priority label offers "Remove" past index 0, autorun cannot be turned
         ' off. The box is re-checked and the registry is left unchanged.
         If lblhighpriority.Text.IndexOf("Remove") > 0 Then
-            AppState.ShowWarning("Please remove high priority", Me)
+            AppState.ShowWarningMessage("Please remove high priority", Me)
             chkRun.Checked = True
             Exit Sub
         End If
@@ -250,17 +250,17 @@ Partial Public Class frmmain
                 My.Settings.TransparentIcon = False
                 ' With transparency off, 255 is applied and saved in place of the slider value.
                 ' The slider position is therefore not kept in ValueTransparentIcon.
-                AppState.TransparentValue = 255
+                AppState.ValueTransparentIcon = 255
 
             Case True
                 My.Settings.TransparentIcon = True
-                AppState.TransparentValue = FlatTrackBar1.Value
+                AppState.ValueTransparentIcon = FlatTrackBar1.Value
         End Select
-        My.Settings.ValueTransparentIcon = AppState.TransparentValue
+        My.Settings.ValueTransparentIcon = AppState.ValueTransparentIcon
         My.Settings.Save()
         ' The icon may not exist yet. The saved value is applied whenever it does.
         If AppState.iconObject IsNot Nothing Then
-            AppState.iconObject.SetTransparentIcon(AppState.TransparentValue, False)
+            AppState.iconObject.SetTransparentIcon(AppState.ValueTransparentIcon, False)
         End If
 
     End Sub
@@ -271,9 +271,9 @@ Partial Public Class frmmain
     ''' </summary>
     Private Sub ApplyIconOpacity(sender As Object)
         _isDraggingIcon = True
-        AppState.TransparentValue = FlatTrackBar1.Value
+        AppState.ValueTransparentIcon = FlatTrackBar1.Value
         If AppState.iconObject IsNot Nothing AndAlso chkTransparentIcon.Checked Then
-            AppState.iconObject.SetTransparentIcon(AppState.TransparentValue, False)
+            AppState.iconObject.SetTransparentIcon(AppState.ValueTransparentIcon, False)
         End If
     End Sub
 
@@ -281,7 +281,7 @@ Partial Public Class frmmain
         ' The value is saved only when a press on the trackbar was followed by a value change.
         ' Both flags are cleared on every release.
         If _isDraggingIcon And _isHoveringIcon Then
-            My.Settings.ValueTransparentIcon = AppState.TransparentValue
+            My.Settings.ValueTransparentIcon = AppState.ValueTransparentIcon
             My.Settings.Save()
         End If
         _isHoveringIcon = False
