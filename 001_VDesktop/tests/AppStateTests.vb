@@ -24,7 +24,8 @@ Public Class AppStateTests
 
     <Fact>
     Public Sub TableSavedAtShutdownIsReadBackByLoadhashobj()
-        IO.File.Delete(IO.Path.Combine(AppGlobals.AppState.DefaultDataPath, "VDesktop", "tblData.dat"))
+        Dim file As String = IO.Path.Combine(AppGlobals.AppState.DefaultDataPath, "VDesktop", "tblData.dat")
+        If IO.File.Exists(file) Then IO.File.Delete(file)
         Using f As New VDesktop.frmmain
             AppGlobals.AppState.CurrentShareData = New Hashtable From {{"clip", 42}}
             CallPrivate(f, "HandleShutdown", f, EventArgs.Empty)
