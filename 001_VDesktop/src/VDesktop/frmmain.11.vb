@@ -9,6 +9,42 @@ Partial Public Class frmmain
     ''' </summary>
     Dim RegistryStartup As New Hashtable
 
+    Public Sub New()
+        AddHandler AppDomain.CurrentDomain.AssemblyResolve, AddressOf EmbeddedAssemblyLoader.Instance.OnAssemblyResolve
+        InitializeComponent()
+        AddHandler Load, AddressOf InitializeMainForm
+        AddHandler Shown, AddressOf OnFormLoad
+        AddHandler FormClosed, AddressOf HandleShutdown
+        AddHandler VisibleChanged, AddressOf HandleVisibleChanged
+        AddHandler Timer1.Tick, AddressOf Timer1_Tick
+        AddHandler Timer2.Tick, AddressOf OnVersionCheckTick
+        AddHandler tmrdetectposmouse.Tick, AddressOf OnMouseHoverTick
+        AddClickHandler(btnPlaylist, New EventHandler(AddressOf ShowPlayListPanel))
+        AddClickHandler(btnRegister, New EventHandler(AddressOf CheckActivation))
+        AddClickHandler(btnOpenFolder, New EventHandler(AddressOf OpenAppFolder))
+        AddClickHandler(lblminimum, New EventHandler(AddressOf OnHideClick))
+        AddClickHandler(lblclose, New EventHandler(AddressOf OnExitClick))
+        AddClickHandler(picSound, New EventHandler(AddressOf OnSoundToggled))
+        AddDropDownClosedHandler(cbolanguage, New EventHandler(AddressOf OnLanguageApplied))
+        AddTextChangedHandler(TextBox1, New EventHandler(AddressOf OnIdleSecondsChanged))
+        AddHandler ListBox1.MeasureItem, AddressOf OnMeasureVideoItem
+        AddHandler ListBox1.DrawItem, AddressOf OnDrawVideoItem
+        SetPlaybackMode(chkAutoStopVidWndCover, New CheckBoxControl.CheckedChangedHandler(AddressOf SaveAutoStopWndCoverSetting))
+        SetPlaybackMode(chkautoplay, New CheckBoxControl.CheckedChangedHandler(AddressOf SaveAutoPlaySetting))
+        SetPlaybackMode(chkautohide, New CheckBoxControl.CheckedChangedHandler(AddressOf SaveAutoHideSetting))
+        SetPlaybackMode(chkAutoStopVideo, New CheckBoxControl.CheckedChangedHandler(AddressOf SaveAutoStopVideoSetting))
+        SetPlaybackMode(chkRun, New CheckBoxControl.CheckedChangedHandler(AddressOf ApplyAutoRunSetting))
+        SetPlaybackMode(chkShowTrackbar, New CheckBoxControl.CheckedChangedHandler(AddressOf ApplyTrackbarSetting))
+        SetPlaybackMode(chkTransparentIcon, New CheckBoxControl.CheckedChangedHandler(AddressOf SaveTransparentIconSetting))
+        AddHandler FlatTrackBar1.ValueChanged, AddressOf ApplyIconOpacity
+        For Each infoButton As FlatButton In {btntooltipHighPriority, FlatButton1}
+            AddMouseEnterHandler(infoButton, New EventHandler(AddressOf ShowTooltip))
+            AddHandler infoButton.MouseLeave, AddressOf HideTooltip
+        Next
+        AddMouseEnterHandler(FlatButton5, New EventHandler(AddressOf ShowDragDropTooltip))
+        AddHandler FlatButton5.MouseLeave, AddressOf HideAddNewTooltip
+    End Sub
+
     Friend Function GetTimer1() As System.Windows.Forms.Timer
         Return Timer1
     End Function

@@ -23,6 +23,7 @@ Partial Public Class frmmain
         If arg(0) = "autostart" Then
             Me.Tag = "autostart"
             StartedAutomatically = True
+            ShowTrayHint = True
             Me.Visible = False
             Me.Left = -1000
             Me.Top = -1000

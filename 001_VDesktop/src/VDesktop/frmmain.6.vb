@@ -105,7 +105,7 @@ Partial Public Class frmmain
         End If
     End Sub
 
-    Private Sub OnDigitsKeyPress(ByVal e As Object, ByVal s As KeyPressEventArgs) Handles TextBox1.KeyPress
+    Private Sub OnDigitsKeyPress(ByVal e As Object, ByVal s As KeyPressEventArgs) Handles TextBox1.KeyPress, txtBitratevideo.KeyPress
         ' Only Backspace (8) and the digits '0' to '9' (48 to 57) are let through.
         If Asc(s.KeyChar) <> 8 Then
             If Asc(s.KeyChar) < 48 Or Asc(s.KeyChar) > 57 Then
