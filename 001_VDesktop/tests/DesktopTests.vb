@@ -119,6 +119,9 @@ Public Class DesktopTests
             Assert.Equal(100, host.GetFlag())
             host.SetFlag(255, False)
             Assert.Equal(255, host.GetOpacity())
+            host.SetOpacity(100, False)
+            host.FlushState()
+            Assert.Equal(255, host.GetOpacity())
             Assert.True(form.Visible)
         End Using
     End Sub
