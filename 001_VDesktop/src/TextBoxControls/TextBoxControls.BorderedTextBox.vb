@@ -142,11 +142,19 @@ Namespace TextBoxControls
             If Not Me.Controls.Contains(TB) Then Me.Controls.Add(TB)
         End Sub
 
-        Private Sub OnBaseTextChanged(ByVal s As Object, ByVal e As EventArgs)
+        Sub New()
+            MyBase.New()
+            ' OnTextChanged sets a transparent BackColor, which needs SupportsTransparentBackColor.
+            SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.SupportsTransparentBackColor Or ControlStyles.UserPaint Or ControlStyles.ResizeRedraw, True)
+            TB = New TextBox With {.BorderStyle = BorderStyle.None, .Location = New Point(5, 5), .Width = Width - 10}
+            _MaxLength = TB.MaxLength
+        End Sub
+
+        Private Sub OnBaseTextChanged(ByVal s As Object, ByVal e As EventArgs) Handles TB.TextChanged
             Me.Text = TB.Text
         End Sub
 
-        Private Sub OnBaseKeyDown(ByVal s As Object, ByVal e As KeyEventArgs)
+        Private Sub OnBaseKeyDown(ByVal s As Object, ByVal e As KeyEventArgs) Handles TB.KeyDown
             If e.Control AndAlso e.KeyCode = Keys.C Then
                 TB.Copy()
                 ' Suppressing the key press stops the shortcut's character from also reaching the

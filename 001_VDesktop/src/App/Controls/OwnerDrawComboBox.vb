@@ -77,6 +77,18 @@ Friend Class OwnerDrawComboBox : Inherits ComboBox
     Dim _ItemColor, _BaseColor, _HighlightColor As Color
 #End Region
 
+    Sub New()
+        ' OnPaint draws the face only with UserPaint, and DrawListItem runs only when owner-drawn.
+        SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.UserPaint Or ControlStyles.ResizeRedraw, True)
+        DrawMode = DrawMode.OwnerDrawFixed
+        DropDownStyle = ComboBoxStyle.DropDownList
+        ' Mono sizes a drop-down combo to Font.Height + 8; this font keeps it at the 18 px below.
+        Font = New Font("Segoe UI", 6.0F)
+        _BaseColor = Color.FromArgb(45, 45, 48)
+        _ItemColor = Color.FromArgb(63, 63, 70)
+        _HighlightColor = RenderResources.PaintBuffer.DefaultFillColor
+    End Sub
+
     Private Property StartIndex() As Integer
         Get
             Return _StartIndex
