@@ -40,5 +40,11 @@ Namespace VDesktop
             MyBase.OnValueChanged(e)
             Invalidate()
         End Sub
+
+        ' Mono repaints only part of the thumb on release, which leaves a trace of its own thumb.
+        Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
+            MyBase.OnMouseUp(e)
+            Invalidate()
+        End Sub
     End Class
 End Namespace

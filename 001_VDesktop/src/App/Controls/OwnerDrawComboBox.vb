@@ -61,6 +61,8 @@ Friend Class OwnerDrawComboBox : Inherits ComboBox
 
     Protected Overrides Sub OnDrawItem(ByVal e As System.Windows.Forms.DrawItemEventArgs)
         MyBase.OnDrawItem(e)
+        ' Mono draws the face's item (ComboBoxEdit) inside each paint; invalidating then would repaint without end.
+        If (e.State And DrawItemState.ComboBoxEdit) = DrawItemState.ComboBoxEdit Then Return
         Me.Invalidate()
 
         If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
@@ -84,6 +86,7 @@ Friend Class OwnerDrawComboBox : Inherits ComboBox
         DropDownStyle = ComboBoxStyle.DropDownList
         ' Mono sizes a drop-down combo to Font.Height + 8; this font keeps it at the 18 px below.
         Font = New Font("Segoe UI", 6.0F)
+        ItemHeight = 16
         _BaseColor = Color.FromArgb(45, 45, 48)
         _ItemColor = Color.FromArgb(63, 63, 70)
         _HighlightColor = RenderResources.PaintBuffer.DefaultFillColor
@@ -125,7 +128,6 @@ Friend Class OwnerDrawComboBox : Inherits ComboBox
 
             e.Graphics.DrawString(Me.GetItemText(Me.Items(e.Index)), New Font("Segoe UI", 8), Brushes.White,
             New Rectangle(e.Bounds.X + 2, e.Bounds.Y + 2, e.Bounds.Width, e.Bounds.Height))
-            e.Graphics.Dispose()
         End If
     End Sub
     Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
