@@ -1,4 +1,3 @@
-' The tests that create frmmain need the theme controls of issue 4.
 Public Class AppStateTests
     Private Const Hidden As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
 
@@ -10,12 +9,11 @@ Public Class AppStateTests
         GetType(VDesktop.frmmain).GetMethod(name, Hidden).Invoke(form, If(args.Length = 0, Nothing, args))
     End Sub
 
-    ' Needs the check box control (issue 4) and its handler wiring (issue 3).
     <Fact>
     Public Sub AutoHideCheckBoxIsSavedAndReadBack()
         Using f As New VDesktop.frmmain
-            For Each value In {True, False}
-                f.chkautohide.Checked = value
+            For Each value In {Not f.chkautohide.Checked, f.chkautohide.Checked}
+                RaiseClick(f.chkautohide)
                 Assert.Equal(value, New Global.My.MySettings().AutoHideIcon)
                 Assert.Equal(value, AppGlobals.AppState.AutoHideIcon)
             Next

@@ -1,7 +1,8 @@
 Namespace VDesktop
     ''' <summary>
     ''' A flat check box: a box in oDfXNHhGKa with a JIUXvGqPqa mark when checked, then Text. A
-    ''' click toggles Checked; every change of Checked calls the joined handler with the box.
+    ''' click toggles Checked and calls the joined handler with the box; a change made by code
+    ''' (Checked, SetChecked) calls no handler, as the settings are loaded into the boxes at start.
     ''' </summary>
     Public Class CheckBoxControl
         Inherits Control
@@ -27,7 +28,6 @@ Namespace VDesktop
                 If _checked = value Then Return
                 _checked = value
                 Invalidate()
-                If _checkedChanged IsNot Nothing Then _checkedChanged(Me)
             End Set
         End Property
 
@@ -60,6 +60,7 @@ Namespace VDesktop
         Protected Overrides Sub OnClick(ByVal e As EventArgs)
             MyBase.OnClick(e)
             Checked = Not Checked
+            If _checkedChanged IsNot Nothing Then _checkedChanged(Me)
         End Sub
 
         Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
