@@ -106,7 +106,8 @@ Partial Public Class frmmain
 #Disable Warning IDE1006 ' Estilos de nombres
     Public Sub Timer1_Tick(sender As System.Object, e As System.EventArgs)
 #Enable Warning IDE1006 ' Estilos de nombres
-        If Not Process.GetCurrentProcess().Responding Then
+        ' Mono's Process.Responding is always False, so it is asked only on .NET.
+        If Type.GetType("Mono.Runtime") Is Nothing AndAlso Not Process.GetCurrentProcess().Responding Then
             Return
         End If
 

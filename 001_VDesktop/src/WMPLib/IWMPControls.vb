@@ -10,6 +10,10 @@ Namespace WMPLib
     Default ReadOnly Property isAvailable(<[In](), MarshalAs(UnmanagedType.BStr)> ByVal bstrItem As String) As Boolean
     <DispId(51)> _
     Sub play()
+    <DispId(52)> _
+    Sub [stop]()
+    <DispId(53)> _
+    Sub pause()
 
     <DispId(56)> _
     Property currentPosition() As Double

@@ -1,0 +1,203 @@
+Imports System.IO
+Imports System.Reflection
+Imports AppGlobals
+Imports VDesktop
+
+' The player's jobs through frmmain and MediaDesktop. frmmain is shown (Mono lists only shown forms
+' in OpenForms) and its list filled by its own RefreshVideoList. Protected On* methods raise the
+' controls' real events; reflection calls frmmain's private RefreshVideoList and DeleteSelectedVideo,
+' which only Load's wiring reaches. The video files are not media: the stand-in reports duration 0.
+Public Class PlayerFixture
+    Implements IDisposable
+
+    Public ReadOnly Main As frmmain
+
+    Public Sub New()
+        Main = New frmmain()
+        For Each name In {"pt_a.mp4", "pt_b.wmv", "pt_c.mp4"}
+            File.WriteAllText(Path.Combine(Application.StartupPath, name), "not a video")
+        Next
+        Try
+            Main.Show()
+            PlayerTests.Refresh(Main)
+        Catch
+            Dispose()
+            Throw
+        End Try
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        PlayerTests.ClosePlayers()
+        Main.Dispose()
+        For Each name In {"pt_a.mp4", "pt_b.wmv", "pt_c.mp4"}
+            File.Delete(Path.Combine(Application.StartupPath, name))
+        Next
+    End Sub
+End Class
+
+Public Class PlayerTests
+    Implements IClassFixture(Of PlayerFixture)
+    Const Paused As Integer = 2, Playing As Integer = 3
+    Private ReadOnly Main As frmmain
+
+    Public Sub New(fixture As PlayerFixture)
+        Main = fixture.Main
+        ClosePlayers()
+        AppState.VideoUrlTonext = Nothing
+        AppState.AutoPlayVideo = False
+        AppState.VPPause = True
+        AppState.VAutoPause = True
+        AppState.myhastableVideosinSeccion.Clear()
+    End Sub
+
+    Shared Sub ClosePlayers()
+        For Each md In Application.OpenForms.OfType(Of MediaDesktop).ToList()
+            md.Close()
+        Next
+    End Sub
+
+    Shared Function CallPrivate(target As Object, name As String, ParamArray args() As Object) As Object
+        Return target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
+    End Function
+
+    Shared Sub Refresh(main As frmmain)
+        CallPrivate(main, "RefreshVideoList")
+        WaitThumbnails(main)
+    End Sub
+
+    Shared Sub WaitThumbnails(main As frmmain)
+        Dim thumbs = GetType(frmmain).GetField("CleanupThread", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Pump(Function() Not CType(thumbs.GetValue(main), Threading.Thread).IsAlive, 5)
+    End Sub
+
+    Shared Sub Pump(done As Func(Of Boolean), seconds As Double)
+        Dim until = Date.Now.AddSeconds(seconds)
+        Do Until done() OrElse Date.Now > until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
+
+    Function IndexOf(name As String) As Integer
+        For i = 0 To Main.ListBox1.Items.Count - 1
+            If CType(Main.ListBox1.Items(i), VideoItem).Name = name Then Return i
+        Next
+        Return -1
+    End Function
+
+    Function PathOf(index As Integer) As String
+        Dim item = CType(Main.ListBox1.Items(index), VideoItem)
+        Return Application.StartupPath & "\" & item.Name & "." & item.typefile
+    End Function
+
+    Function Player() As Object
+        Return Application.OpenForms.OfType(Of MediaDesktop).Single().Controls.Find("mplayer", True)(0)
+    End Function
+
+    ' Double-clicks the item; with no player open yet, Timer1's tick creates it.
+    Sub Choose(index As Integer)
+        Main.ListBox1.SelectedIndex = index
+        CallPrivate(Main.ListBox1, "OnDoubleClick", EventArgs.Empty)
+        If Main.Timer1.Enabled Then Main.Timer1_Tick(Main.Timer1, EventArgs.Empty)
+    End Sub
+
+    Sub Click(control As Control)
+        CallPrivate(control, "OnClick", EventArgs.Empty)
+    End Sub
+
+    <Fact>
+    Public Sub DoubleClickOpensOnePlayerAndLaterChoicesSwitchIt()
+        Dim a = IndexOf("pt_a"), b = IndexOf("pt_b")
+        Main.ListBox1.SelectedIndex = a
+        CallPrivate(Main.ListBox1, "OnDoubleClick", EventArgs.Empty)
+        Assert.True(Main.Timer1.Enabled)
+        Main.Timer1_Tick(Main.Timer1, EventArgs.Empty)
+        Dim first = Application.OpenForms.OfType(Of MediaDesktop).Single()
+        Assert.Equal(PathOf(a), Player().URL)
+        Assert.Equal(Playing, CInt(Player().playState))
+        Assert.Equal(PathOf(a), AppState.PathVideo)
+        Assert.Equal(a, Global.My.MySettings.Default.IndexItemSelected)
+
+        Choose(b)
+        Assert.Same(first, Application.OpenForms.OfType(Of MediaDesktop).Single())
+        Assert.Equal(PathOf(b), Player().URL)
+        Assert.Equal(b, Global.My.MySettings.Default.IndexItemSelected)
+    End Sub
+
+    <Fact>
+    Public Sub PlayPauseTogglesStateAndIconAndMuteFollowsIsMuted()
+        Main.ImageList1.Images(0) = New Bitmap(32, 32).WithColor(Color.Red)
+        Main.ImageList1.Images(1) = New Bitmap(32, 32).WithColor(Color.Lime)
+        Choose(IndexOf("pt_a"))
+        Click(Main.picPlayPause)
+        Assert.Equal(Paused, CInt(Player().playState))
+        Assert.Equal(Color.Lime.ToArgb(), CType(Main.picPlayPause.BackgroundImage, Bitmap).GetPixel(16, 16).ToArgb())
+        Click(Main.picPlayPause)
+        Assert.Equal(Playing, CInt(Player().playState))
+        Assert.Equal(Color.Red.ToArgb(), CType(Main.picPlayPause.BackgroundImage, Bitmap).GetPixel(16, 16).ToArgb())
+
+        Dim md = Application.OpenForms.OfType(Of MediaDesktop).Single()
+        AppState.IsMuted = True
+        md.SoundEnable()
+        Assert.True(Player().settings.mute)
+        AppState.IsMuted = False
+        md.SoundEnable()
+        Assert.False(Player().settings.mute)
+    End Sub
+
+    <Fact>
+    Public Sub DraggingTheTrackBarSeeksAndPlaysOn()
+        Choose(IndexOf("pt_a"))
+        Dim bar = Main.CoolTrackBar1
+        bar.Maximum = 60000
+        CallPrivate(bar, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+        bar.Value = 42500
+        CallPrivate(bar, "OnScroll", EventArgs.Empty)
+        Assert.Equal(Paused, CInt(Player().playState))
+        CallPrivate(bar, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+        Assert.Equal(Playing, CInt(Player().playState))
+        Assert.InRange(CDbl(Player().Ctlcontrols.currentPosition), 42.0, 42.9)
+    End Sub
+
+    <Fact>
+    Public Sub AutoPlayMovesOnAfterThePlayingTimeOnly()
+        AppState.AutoPlayVideo = True
+        AppState.SlideshowSeconds = 1
+        Dim a = IndexOf("pt_a")
+        Dim nextIndex = (a + 1) Mod Main.ListBox1.Items.Count
+        Choose(a)
+        Click(Main.picPlayPause)
+        Pump(Function() False, 1.5)
+        Assert.Equal(PathOf(a), Player().URL)
+
+        Click(Main.picPlayPause)
+        Pump(Function() Player().URL <> PathOf(a), 3)
+        Assert.Equal(PathOf(nextIndex), Player().URL)
+        Assert.Equal(Playing, CInt(Player().playState))
+        Assert.Equal(nextIndex, Global.My.MySettings.Default.IndexItemSelected)
+        Assert.Equal(PathOf(nextIndex), Global.My.MySettings.Default.URLVIDEO)
+    End Sub
+
+    <Fact>
+    Public Sub DeletingThePlayingItemSwitchesToFileNotFound()
+        Dim c = IndexOf("pt_c")
+        Dim file = PathOf(c)
+        Choose(c)
+        CallPrivate(Main, "DeleteSelectedVideo", Nothing, EventArgs.Empty)
+        WaitThumbnails(Main)
+        Assert.Equal(Application.StartupPath & "\filenotfound.wmv", Player().URL)
+        Assert.Equal(Player().URL, AppState.PathVideo)
+        Assert.False(IO.File.Exists(file))
+        Assert.Equal(-1, IndexOf("pt_c"))
+    End Sub
+End Class
+
+Module BitmapFill
+    <Runtime.CompilerServices.Extension>
+    Function WithColor(bmp As Bitmap, c As Color) As Bitmap
+        Using g = Graphics.FromImage(bmp)
+            g.Clear(c)
+        End Using
+        Return bmp
+    End Function
+End Module
