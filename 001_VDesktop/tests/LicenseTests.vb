@@ -1,6 +1,3 @@
-Imports AppGlobals
-Imports VDesktop
-
 Public Class LicenseTests
     Private Shared ReadOnly Settings As Global.My.MySettings = Global.My.MySettings.Default
 
@@ -14,15 +11,15 @@ Public Class LicenseTests
 
     ' Runs the program's own start-up check on the given licence text and returns the licensed flag.
     Private Shared Function CheckLicense(text As String) As Boolean
-        AppState.cvlv9VdNDl = text
-        AppState.tMPv3IUVej = True
-        frmmain.EmbeddedAssemblyLoader.Instance.CheckLicense()
-        Return AppState.tMPv3IUVej
+        AppGlobals.AppState.cvlv9VdNDl = text
+        AppGlobals.AppState.tMPv3IUVej = True
+        VDesktop.frmmain.EmbeddedAssemblyLoader.Instance.CheckLicense()
+        Return AppGlobals.AppState.tMPv3IUVej
     End Function
 
     <Fact>
     Public Sub Crc32IsTheStandardChecksum()
-        Assert.Equal(3421780262UI, Crc32.ComputeChecksum(System.Text.Encoding.ASCII.GetBytes("123456789")))
+        Assert.Equal(3421780262UI, VDesktop.Crc32.ComputeChecksum(System.Text.Encoding.ASCII.GetBytes("123456789")))
     End Sub
 
     <Fact>
@@ -54,17 +51,30 @@ Public Class LicenseTests
         Assert.False(CheckLicense(ForgedKey(id)))
     End Sub
 
+    Private Shared Function LicenseFileText() As String
+        Dim licenseFile As String = Application.StartupPath & "\license.lic"
+        Return If(IO.File.Exists(licenseFile), IO.File.ReadAllText(licenseFile), Nothing)
+    End Function
+
     <Fact>
     Public Sub EnterKeyFormRefusesAMadeUpKey()
-        Dim licenseFile As String = Application.StartupPath & "\license.lic"
+        Dim before As String = LicenseFileText()
         CheckLicense("freeware")
-        Using form As New frmenterkey()
+        Using form As New VDesktop.frmenterkey()
             form.Show()
             form.txtKey.Text = ForgedKey(Settings.IDComputer)
+            ' Closes the refusal message if it is shown modally.
+            Dim closer As New Timer With {.Interval = 300, .Enabled = True}
+            AddHandler closer.Tick, Sub()
+                                        For Each other As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f IsNot form).ToList()
+                                            other.Close()
+                                        Next
+                                    End Sub
             form.OnRegisterClick(form.btnRegister, EventArgs.Empty)
+            closer.Dispose()
             Assert.Equal(Settings.IDComputer, form.txtComputerId.Text)
-            Assert.False(AppState.tMPv3IUVej)
-            Assert.False(IO.File.Exists(licenseFile))
+            Assert.False(AppGlobals.AppState.tMPv3IUVej)
+            Assert.Equal(before, LicenseFileText())
         End Using
     End Sub
 End Class
