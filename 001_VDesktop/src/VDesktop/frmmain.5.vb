@@ -84,7 +84,7 @@ Partial Public Class frmmain
         My.Settings.Save()
         Try
             ' A failed save is ignored so that shutdown can continue.
-            SaveHashtable("tblData.dat", AppGlobals.AppState.myhastableVideosinSeccion)
+            SaveHashtable("tblData.dat", AppGlobals.AppState.CurrentShareData)
         Catch ex As Exception
         End Try
 
@@ -106,7 +106,8 @@ Partial Public Class frmmain
 #Disable Warning IDE1006 ' Estilos de nombres
     Public Sub Timer1_Tick(sender As System.Object, e As System.EventArgs)
 #Enable Warning IDE1006 ' Estilos de nombres
-        If Not Process.GetCurrentProcess().Responding Then
+        ' Mono's Process.Responding is always False, so it is asked only on .NET.
+        If Type.GetType("Mono.Runtime") Is Nothing AndAlso Not Process.GetCurrentProcess().Responding Then
             Return
         End If
 
@@ -235,7 +236,7 @@ Partial Public Class frmmain
 #Disable Warning IDE1006 ' Estilos de nombres
     Public Sub Loadhashobj(filename As String, ByRef obj As Hashtable)
 #Enable Warning IDE1006 ' Estilos de nombres
-        Dim c As String = String.Concat(AppGlobals.AppState.myApplicationdataFolder, "\VDesktop\", filename)
+        Dim c As String = String.Concat(AppGlobals.AppState.DefaultDataPath, "\VDesktop\", filename)
         Dim fstream As IO.FileStream
         If IO.File.Exists(c) Then
             fstream = New IO.FileStream(c, System.IO.FileMode.Open)
