@@ -1,29 +1,21 @@
 Imports System.IO
-Imports System.Reflection
 Imports AppGlobals
 Imports VDesktop
 
 ' The player's jobs through frmmain and MediaDesktop. frmmain is shown (Mono lists only shown forms
-' in OpenForms) and its list filled by its own RefreshVideoList. Protected On* methods raise the
-' controls' real events; reflection calls frmmain's private RefreshVideoList and DeleteSelectedVideo,
-' which only Load's wiring reaches. The video files are not media: the stand-in reports duration 0.
+' in OpenForms), so Load lists the test's files. Protected On* methods raise the controls' real
+' events. The video files are not media: the stand-in reports duration 0.
 Public Class PlayerFixture
     Implements IDisposable
 
     Public ReadOnly Main As frmmain
 
     Public Sub New()
-        Main = New frmmain()
         For Each name In {"pt_a.mp4", "pt_b.wmv", "pt_c.mp4"}
             File.WriteAllText(Path.Combine(Application.StartupPath, name), "not a video")
         Next
-        Try
-            Main.Show()
-            PlayerTests.Refresh(Main)
-        Catch
-            Dispose()
-            Throw
-        End Try
+        Main = ShowMain()
+        WaitThumbnails(Main)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -56,27 +48,6 @@ Public Class PlayerTests
         Next
     End Sub
 
-    Shared Function CallPrivate(target As Object, name As String, ParamArray args() As Object) As Object
-        Return target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
-    End Function
-
-    Shared Sub Refresh(main As frmmain)
-        CallPrivate(main, "RefreshVideoList")
-        WaitThumbnails(main)
-    End Sub
-
-    Shared Sub WaitThumbnails(main As frmmain)
-        Dim thumbs = GetType(frmmain).GetField("CleanupThread", BindingFlags.NonPublic Or BindingFlags.Instance)
-        Pump(Function() Not CType(thumbs.GetValue(main), Threading.Thread).IsAlive, 5)
-    End Sub
-
-    Shared Sub Pump(done As Func(Of Boolean), seconds As Double)
-        Dim until = Date.Now.AddSeconds(seconds)
-        Do Until done() OrElse Date.Now > until
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-    End Sub
 
     Function IndexOf(name As String) As Integer
         For i = 0 To Main.ListBox1.Items.Count - 1
@@ -97,19 +68,19 @@ Public Class PlayerTests
     ' Double-clicks the item; with no player open yet, Timer1's tick creates it.
     Sub Choose(index As Integer)
         Main.ListBox1.SelectedIndex = index
-        CallPrivate(Main.ListBox1, "OnDoubleClick", EventArgs.Empty)
+        CallHidden(Main.ListBox1, "OnDoubleClick", EventArgs.Empty)
         If Main.Timer1.Enabled Then Main.Timer1_Tick(Main.Timer1, EventArgs.Empty)
     End Sub
 
     Sub Click(control As Control)
-        CallPrivate(control, "OnClick", EventArgs.Empty)
+        CallHidden(control, "OnClick", EventArgs.Empty)
     End Sub
 
     <Fact>
     Public Sub DoubleClickOpensOnePlayerAndLaterChoicesSwitchIt()
         Dim a = IndexOf("pt_a"), b = IndexOf("pt_b")
         Main.ListBox1.SelectedIndex = a
-        CallPrivate(Main.ListBox1, "OnDoubleClick", EventArgs.Empty)
+        CallHidden(Main.ListBox1, "OnDoubleClick", EventArgs.Empty)
         Assert.True(Main.Timer1.Enabled)
         Main.Timer1_Tick(Main.Timer1, EventArgs.Empty)
         Dim first = Application.OpenForms.OfType(Of MediaDesktop).Single()
@@ -150,11 +121,11 @@ Public Class PlayerTests
         Choose(IndexOf("pt_a"))
         Dim bar = Main.CoolTrackBar1
         bar.Maximum = 60000
-        CallPrivate(bar, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+        CallHidden(bar, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
         bar.Value = 42500
-        CallPrivate(bar, "OnScroll", EventArgs.Empty)
+        CallHidden(bar, "OnScroll", EventArgs.Empty)
         Assert.Equal(Paused, CInt(Player().playState))
-        CallPrivate(bar, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+        CallHidden(bar, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
         Assert.Equal(Playing, CInt(Player().playState))
         Assert.InRange(CDbl(Player().Ctlcontrols.currentPosition), 42.0, 42.9)
     End Sub
@@ -183,7 +154,7 @@ Public Class PlayerTests
         Dim c = IndexOf("pt_c")
         Dim file = PathOf(c)
         Choose(c)
-        CallPrivate(Main, "DeleteSelectedVideo", Nothing, EventArgs.Empty)
+        Main.ListBox1.ContextMenu.MenuItems(0).PerformClick()
         WaitThumbnails(Main)
         Assert.Equal(Application.StartupPath & "\filenotfound.wmv", Player().URL)
         Assert.Equal(Player().URL, AppState.PathVideo)

@@ -1,0 +1,137 @@
+Imports System.IO
+Imports AppGlobals
+Imports VDesktop
+
+Public Class MainWindowFixture
+    Implements IDisposable
+
+    Public ReadOnly Main As frmmain = ShowMain()
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each player In Application.OpenForms.OfType(Of MediaDesktop).ToList()
+            player.Close()
+        Next
+        Main.Dispose()
+    End Sub
+End Class
+
+' frmmain's own jobs, through the events its constructor joins. Files go into the program folder,
+' Application.StartupPath, and are removed again.
+Public Class FrmMainTests
+    Implements IClassFixture(Of MainWindowFixture)
+    Private ReadOnly Main As frmmain
+    Private ReadOnly Folder As String = Application.StartupPath
+
+    Public Sub New(fixture As MainWindowFixture)
+        Main = fixture.Main
+    End Sub
+
+    Private Function Listed() As String()
+        WaitThumbnails(Main)
+        Return Main.ListBox1.Items.Cast(Of VideoItem).Select(Function(v) v.Name & "." & v.typefile).ToArray()
+    End Function
+
+    Private Sub WithFiles(names As String(), test As Action)
+        For Each name In names
+            File.WriteAllText(Path.Combine(Folder, name), "")
+        Next
+        Try
+            test()
+        Finally
+            For Each name In names
+                File.Delete(Path.Combine(Folder, name))
+            Next
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PlaylistButtonListsTheVideosOfTheProgramFolder()
+        WithFiles({"fm_one.mp4", "fm_two.wmv", "fm_note.txt", "fm_clip.mp4.part"},
+            Sub()
+                CallHidden(Main.btnPlaylist, "OnClick", EventArgs.Empty)
+                Dim names = Listed()
+                Assert.Contains("fm_one.mp4", names)
+                Assert.Contains("fm_two.wmv", names)
+                Assert.DoesNotContain(names, Function(n) n.StartsWith("fm_note") OrElse n.StartsWith("fm_clip"))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DroppedVideosAreCopiedAndListedOnce()
+        Dim source = Path.Combine(Path.GetTempPath(), "fm_drop")
+        Directory.CreateDirectory(source)
+        Dim dropped = {"fm_new.wmv", "fm_seen.mp4", "fm_readme.txt"}.Select(Function(n) Path.Combine(source, n)).ToArray()
+        For Each file In dropped
+            IO.File.WriteAllText(file, "dropped")
+        Next
+        WithFiles({"fm_seen.mp4"},
+            Sub()
+                CallHidden(Main.btnPlaylist, "OnClick", EventArgs.Empty)
+                Dim before = Listed().Length
+                Dim data As New DataObject(DataFormats.FileDrop, dropped)
+                CallHidden(Main.ListBox1, "OnDragDrop", New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+                Dim names = Listed()
+                Assert.Equal(before + 1, names.Length)
+                Assert.Contains("fm_new.wmv", names)
+                Assert.Equal("dropped", File.ReadAllText(Path.Combine(Folder, "fm_new.wmv")))
+                Assert.Equal("", File.ReadAllText(Path.Combine(Folder, "fm_seen.mp4")))
+                Assert.False(File.Exists(Path.Combine(Folder, "fm_readme.txt")))
+            End Sub)
+        File.Delete(Path.Combine(Folder, "fm_new.wmv"))
+        Directory.Delete(source, True)
+    End Sub
+
+    <Fact>
+    Public Sub DeleteRemovesTheFileAndKeepsASelection()
+        WithFiles({"fm_zz1.mp4", "fm_zz2.mp4"},
+            Sub()
+                CallHidden(Main.btnPlaylist, "OnClick", EventArgs.Empty)
+                Dim names = Listed()
+                Main.ListBox1.SelectedIndex = names.Length - 1
+                Global.My.MySettings.Default.IndexItemSelected = -1
+                Main.ListBox1.ContextMenu.MenuItems(0).PerformClick()
+                Dim left = Listed()
+                Assert.False(File.Exists(Path.Combine(Folder, names.Last())))
+                Assert.Equal(names.Take(names.Length - 1), left)
+                Assert.Equal(left.Length - 1, Main.ListBox1.SelectedIndex)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub NumberBoxesTakeDigitsAndIdleSecondsAreAtLeastSix()
+        For Each box In {Main.TextBox1, Main.txtBitratevideo}
+            For Each key In {"7"c, ChrW(8), "a"c}
+                Dim press As New KeyPressEventArgs(key)
+                CallHidden(box, "OnKeyPress", press)
+                Assert.Equal(key = "a"c, press.Handled)
+            Next
+        Next
+        Main.TextBox1.Text = "3"
+        Assert.Equal(3, AppState.IdleSeconds)
+        CallHidden(Main.TextBox1, "OnMouseLeave", EventArgs.Empty)
+        Assert.Equal("6", Main.TextBox1.Text)
+        Assert.Equal(6, AppState.IdleSeconds)
+    End Sub
+
+    <Fact>
+    Public Sub SlideshowChoiceGivesItsSeconds()
+        Dim seconds = {30, 45, 60, 90, 120}
+        For index = 0 To 4
+            Main.cbotimeplayshow.SelectedIndex = index
+            Assert.Equal(seconds(index), AppState.SlideshowSeconds)
+            Assert.Equal(index, Global.My.MySettings.Default.timeslideshow)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub LayoutToggleDocksAndRestoresTheSavedSizes()
+        Dim size = Main.Size, listHeight = Main.ListBox1.Height, barTop = Main.PTrackBar.Top
+        CallHidden(Main.lblMaximum, "OnClick", EventArgs.Empty)
+        Assert.Equal(Screen.PrimaryScreen.WorkingArea.Height, Main.Height)
+        Assert.Equal(Main.GroupPlayList.Width, Main.Width)
+        CallHidden(Main.lblMaximum, "OnClick", EventArgs.Empty)
+        Assert.Equal(size, Main.Size)
+        Assert.Equal(listHeight, Main.ListBox1.Height)
+        Assert.Equal(barTop, Main.PTrackBar.Top)
+    End Sub
+End Class
