@@ -124,14 +124,69 @@ Public Class FrmMainTests
     End Sub
 
     <Fact>
-    Public Sub LayoutToggleDocksAndRestoresTheSavedSizes()
+    Public Sub HideDocksToTheTrayAndTheLayoutToggleRestoresTheSavedSizes()
+        ' Hiding starts the player's worker, which reports to the UI thread's context, as in the program.
+        Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
         Dim size = Main.Size, listHeight = Main.ListBox1.Height, barTop = Main.PTrackBar.Top
-        CallHidden(Main.lblMaximum, "OnClick", EventArgs.Empty)
+        CallHidden(Main.lblminimum, "OnClick", EventArgs.Empty)
+        Assert.False(Main.Visible)
         Assert.Equal(Screen.PrimaryScreen.WorkingArea.Height, Main.Height)
         Assert.Equal(Main.GroupPlayList.Width, Main.Width)
+        CallHidden(Main, "HandleTrayClick", Main.NotifyIcon, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+        Assert.True(Main.Visible)
+        For Each docked In {False, True}
+            CallHidden(Main.lblMaximum, "OnClick", EventArgs.Empty)
+            Assert.Equal(docked, Main.Height = Screen.PrimaryScreen.WorkingArea.Height)
+        Next
         CallHidden(Main.lblMaximum, "OnClick", EventArgs.Empty)
         Assert.Equal(size, Main.Size)
         Assert.Equal(listHeight, Main.ListBox1.Height)
         Assert.Equal(barTop, Main.PTrackBar.Top)
     End Sub
+
+    <Fact>
+    Public Sub RunAtStartBoxWritesTheRunValue()
+        Dim run = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run")
+        Main.lblhighpriority.Text = "       Set high priority"
+        For Each turnedOn In {Not Main.chkRun.Checked, Main.chkRun.Checked}
+            CallHidden(Main.chkRun, "OnClick", EventArgs.Empty)
+            Assert.Equal(If(turnedOn, Application.ExecutablePath & " autostart", Nothing), run.GetValue("VDesktop"))
+            Assert.Equal(turnedOn, Main.lblhighpriority.Enabled)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub AMissingLibraryIsLoadedFromTheEmbeddedResources()
+        Dim loader = frmmain.EmbeddedAssemblyLoader.Instance
+        Dim library = loader.OnAssemblyResolve(Nothing, New ResolveEventArgs("TagLibSharp, Version=9.9.9.9"))
+        Assert.Equal("TagLibSharp", library.GetName().Name)
+        Assert.Null(loader.OnAssemblyResolve(Nothing, New ResolveEventArgs("NotEmbedded")))
+    End Sub
+End Class
+
+' The start in another language needs a main window of its own, loaded with the saved settings.
+Public Class StartTests
+    <Fact>
+    Public Sub StartShowsTheSavedLanguageAndSettings()
+        Dim settings = Global.My.MySettings.Default
+        settings.language = "vi"
+        settings.AutoHideIcon = True
+        settings.SecondIdleSystem = 42
+        settings.Save()
+        Try
+            Using started = ShowMain()
+                Assert.Equal("Thêm mới", started.btnAddNew.Text)
+                Assert.Equal(1, started.cbolanguage.SelectedIndex)
+                Assert.True(started.chkautohide.Checked)
+                Assert.Equal("42", started.TextBox1.Text)
+                Assert.Equal("VDesktop " & Application.ProductVersion, started.NotifyIcon.Text)
+            End Using
+        Finally
+            settings.language = "en"
+            settings.AutoHideIcon = False
+            settings.SecondIdleSystem = 30
+            settings.Save()
+        End Try
+    End Sub
+
 End Class

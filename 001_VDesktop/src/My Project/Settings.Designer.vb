@@ -16,6 +16,17 @@ Namespace My
             End Get
         End Property
 
+        ''' <summary>
+        ''' Mono writes a setting that was never assigned as an empty value, which then reads back as
+        ''' "" instead of its default, so each setting is assigned before the save.
+        ''' </summary>
+        Public Overrides Sub Save()
+            For Each setting As Global.System.Configuration.SettingsProperty In Me.Properties
+                Me(setting.Name) = Me(setting.Name)
+            Next
+            MyBase.Save()
+        End Sub
+
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("")>  _
         Public Property IDComputer() As String

@@ -244,6 +244,7 @@ Partial Public Class frmmain
         btnRegister.Visible = True
         btnPlaylist.Visible = True
         btnabout.Visible = True
+        GroupControlBox.Visible = True
 
         ShowPlayListPanel(Nothing, Nothing)
         Me.picPlayPause.Visible = True
