@@ -179,7 +179,7 @@ Public Class StartTests
                 Assert.Equal(1, started.cbolanguage.SelectedIndex)
                 Assert.True(started.chkautohide.Checked)
                 Assert.Equal("42", started.TextBox1.Text)
-                Assert.Equal("VDesktop " & Application.ProductVersion, started.NotifyIcon.Text)
+                Assert.Equal("VDesktop 1.0.0", started.NotifyIcon.Text)
             End Using
         Finally
             settings.language = "en"

@@ -107,13 +107,11 @@ Public Class PlayerTests
         Assert.Equal(Playing, CInt(Player().playState))
         Assert.Equal(Color.Red.ToArgb(), CType(Main.picPlayPause.BackgroundImage, Bitmap).GetPixel(16, 16).ToArgb())
 
-        Dim md = Application.OpenForms.OfType(Of MediaDesktop).Single()
-        AppState.IsMuted = True
-        md.SoundEnable()
-        Assert.True(Player().settings.mute)
-        AppState.IsMuted = False
-        md.SoundEnable()
-        Assert.False(Player().settings.mute)
+        For Each muted In {Not AppState.IsMuted, AppState.IsMuted}
+            Click(Main.picSound)
+            Assert.Equal(muted, AppState.IsMuted)
+            Assert.Equal(muted, CBool(Player().settings.mute))
+        Next
     End Sub
 
     <Fact>

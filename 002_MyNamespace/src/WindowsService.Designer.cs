@@ -11,7 +11,6 @@ namespace MyNamespace {
 
         private void InitializeComponent() {
             components = new System.ComponentModel.Container();
-            this.ServiceName = "vdesktopservice";
         }
     }
 

@@ -37,7 +37,7 @@ Public Class DesktopWatch
         Return AppState.AutoPauseVideo AndAlso CoveredArea(windows) >= CoveredPart
     End Function
 
-    Private Sub ShowIcons(visible As Boolean)
+    Friend Sub ShowIcons(visible As Boolean)
         If _iconsHidden <> visible Then Exit Sub
         Dim command As ShowWindowCommands = If(visible, ShowWindowCommands.Show, ShowWindowCommands.Hide)
         NativeMethods.ShowWindow(DesktopIcons.FindIconList(), command)

@@ -166,13 +166,18 @@ Public Class MediaDesktop
     Private Sub BackgroundWorker1_DoWork(sender As Object, e As DoWorkEventArgs) Handles BackgroundWorker1.DoWork
         Dim watch As New DesktopWatch()
         Dim held As Boolean = False
-        Do Until BackgroundWorker1.CancellationPending
-            If watch.Check() <> held Then
-                held = Not held
-                BackgroundWorker1.ReportProgress(If(held, 1, 0))
-            End If
-            Thread.Sleep(500)
-        Loop
+        Try
+            Do Until BackgroundWorker1.CancellationPending
+                If watch.Check() <> held Then
+                    held = Not held
+                    BackgroundWorker1.ReportProgress(If(held, 1, 0))
+                End If
+                Thread.Sleep(500)
+            Loop
+        Finally
+            ' The icons and taskbar hidden by this watch come back when the main window is shown.
+            watch.ShowIcons(True)
+        End Try
     End Sub
 
     Private Sub BackgroundWorker1_ProgressChanged(sender As Object, e As ProgressChangedEventArgs) Handles BackgroundWorker1.ProgressChanged
