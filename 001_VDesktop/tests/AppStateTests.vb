@@ -1,19 +1,9 @@
 Public Class AppStateTests
-    Private Const Hidden As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
-
-    Private Shared Sub RaiseClick(target As Control)
-        GetType(Control).GetMethod("OnClick", Hidden).Invoke(target, {EventArgs.Empty})
-    End Sub
-
-    Private Shared Sub CallPrivate(form As VDesktop.frmmain, name As String, ParamArray args() As Object)
-        GetType(VDesktop.frmmain).GetMethod(name, Hidden).Invoke(form, If(args.Length = 0, Nothing, args))
-    End Sub
-
     <Fact>
     Public Sub AutoHideCheckBoxIsSavedAndReadBack()
         Using f As New VDesktop.frmmain
             For Each value In {Not f.chkautohide.Checked, f.chkautohide.Checked}
-                RaiseClick(f.chkautohide)
+                CallHidden(f.chkautohide, "OnClick", EventArgs.Empty)
                 Assert.Equal(value, New Global.My.MySettings().AutoHideIcon)
                 Assert.Equal(value, AppGlobals.AppState.AutoHideIcon)
             Next
@@ -26,7 +16,7 @@ Public Class AppStateTests
         If IO.File.Exists(file) Then IO.File.Delete(file)
         Using f As New VDesktop.frmmain
             AppGlobals.AppState.CurrentShareData = New Hashtable From {{"clip", 42}}
-            CallPrivate(f, "HandleShutdown", f, EventArgs.Empty)
+            CallHidden(f, "HandleShutdown", f, EventArgs.Empty)
             AppGlobals.AppState.CurrentShareData = New Hashtable
             f.Loadhashobj("tblData.dat", AppGlobals.AppState.CurrentShareData)
             Assert.Equal(42, AppGlobals.AppState.CurrentShareData("clip"))
@@ -52,7 +42,7 @@ Public Class AppStateTests
         Using f As New VDesktop.frmmain
             For Each name In {"PopulateEnglishStrings", "PopulateVietnameseStrings"}
                 AppGlobals.AppState.Translations.Clear()
-                CallPrivate(f, name)
+                CallHidden(f, name)
                 keys.Add(AppGlobals.AppState.Translations.Keys.Cast(Of String).OrderBy(Function(k) k).ToArray())
             Next
         End Using
@@ -71,40 +61,13 @@ Public Class AppStateTests
     Public Sub AboutButtonOpensAboutAndSettingsPanelClosesIt()
         Using f As New VDesktop.frmmain
             f.GroupControlBox.Tag = f.GroupControlBox.Location
-            RaiseClick(f.btnabout)
+            CallHidden(f.btnabout, "OnClick", EventArgs.Empty)
             Dim about As VDesktop.frmAbout = Application.OpenForms.OfType(Of VDesktop.frmAbout).Single()
             Assert.Same(f, about.Owner)
             Assert.Equal("Version " & GetType(VDesktop.frmmain).Assembly.GetName().Version.ToString(), about.lblVersion.Text)
             Assert.NotEmpty(about.lblCopyright.Text)
-            RaiseClick(f.btnSetting)
+            CallHidden(f.btnSetting, "OnClick", EventArgs.Empty)
             Assert.False(Application.OpenForms.OfType(Of VDesktop.frmAbout).Any)
-        End Using
-    End Sub
-
-    Private Class Grip
-        Inherits Panel
-        Public Sub Mouse(kind As String, x As Integer, y As Integer)
-            Dim e As New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)
-            Select Case kind
-                Case "down" : OnMouseDown(e)
-                Case "move" : OnMouseMove(e)
-                Case "up" : OnMouseUp(e)
-            End Select
-        End Sub
-    End Class
-
-    <Fact>
-    Public Sub DraggingTheControlMovesTheForm()
-        Using form As New Form With {.StartPosition = FormStartPosition.Manual, .Location = New Point(100, 100)}
-            Dim grip As New Grip
-            form.Controls.Add(grip)
-            Dim mover As New VDesktop.MoveFormWithoutBorder(grip, form)
-            grip.Mouse("down", 10, 10)
-            grip.Mouse("move", 40, 30)
-            Assert.Equal(New Point(130, 120), form.Location)
-            grip.Mouse("up", 40, 30)
-            grip.Mouse("move", 60, 60)
-            Assert.Equal(New Point(130, 120), form.Location)
         End Using
     End Sub
 End Class

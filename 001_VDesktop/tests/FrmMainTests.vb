@@ -145,6 +145,17 @@ Public Class FrmMainTests
     End Sub
 
     <Fact>
+    Public Sub DraggingTheSkinMovesTheWindow()
+        Dim start = Main.Location
+        CallHidden(Main.FormSkin1, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0))
+        CallHidden(Main.FormSkin1, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 40, 30, 0))
+        CallHidden(Main.FormSkin1, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 40, 30, 0))
+        Assert.Equal(New Point(start.X + 30, start.Y + 20), Main.Location)
+        CallHidden(Main.FormSkin1, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 90, 90, 0))
+        Assert.Equal(New Point(start.X + 30, start.Y + 20), Main.Location)
+    End Sub
+
+    <Fact>
     Public Sub RunAtStartBoxWritesTheRunValue()
         Dim run = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run")
         Main.lblhighpriority.Text = "       Set high priority"

@@ -1,5 +1,4 @@
 Imports Microsoft.Win32
-Imports System.Reflection
 
 Public Class ServiceInfoTests
     Private Const TestService As String = "vdesktopservice-test9vb"
@@ -21,11 +20,10 @@ Public Class ServiceInfoTests
     ' The label starts as the designer sets it ("Set"), so the handler runs vdesktopservice.exe /i, then /u.
     <Fact>
     Public Sub HighPriorityLabelInstallsAndRemovesTheServiceAndFollowsTheServiceList()
-        Dim flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
         Using form As New VDesktop.frmmain()
             For Each expected As Boolean In {True, False}
-                GetType(VDesktop.frmmain).GetMethod("ToggleServiceInstall", flags).Invoke(form, {Nothing, EventArgs.Empty})
-                Assert.Equal(expected, CBool(GetType(VDesktop.frmmain).GetMethod("IsServiceInstalled", flags).Invoke(form, Nothing)))
+                CallHidden(form.lblhighpriority, "OnClick", EventArgs.Empty)
+                Assert.Equal(expected, CBool(CallHidden(form, "IsServiceInstalled")))
                 Assert.Equal(If(expected, "       Remove high priority", "       Set high priority"), form.lblhighpriority.Text)
             Next
         End Using

@@ -1,9 +1,4 @@
-Imports System.Reflection
-
 Public Class ThemeControlsTests
-    Private Shared Function Call_(target As Object, type As Type, name As String, ParamArray args As Object()) As Object
-        Return type.GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
-    End Function
 
     <Fact>
     Public Sub CheckBoxClickTogglesCheckedAndCallsTheJoinedHandlerOnce()
@@ -11,12 +6,12 @@ Public Class ThemeControlsTests
             Dim chk As VDesktop.CheckBoxControl = f.chkautoplay
             Dim calls As New List(Of Object)
             VDesktop.frmmain.SetPlaybackMode(chk, New VDesktop.CheckBoxControl.CheckedChangedHandler(Sub(s) calls.Add(s)))
-            Call_(chk, GetType(Control), "OnClick", EventArgs.Empty)
+            CallHidden(chk, "OnClick", EventArgs.Empty)
             Assert.True(chk.Checked)
             Assert.Equal(New Object() {chk}, calls.ToArray())
             chk.SetChecked(True)
             Assert.Equal(1, calls.Count)
-            Call_(chk, GetType(Control), "OnClick", EventArgs.Empty)
+            CallHidden(chk, "OnClick", EventArgs.Empty)
             Assert.False(chk.IsChecked())
             Assert.Equal(2, calls.Count)
         End Using
@@ -30,13 +25,13 @@ Public Class ThemeControlsTests
             AddHandler bar.ValueChanged, Sub(s) raised += 1
             bar.Value = 300
             Assert.Equal(255, bar.Value)
-            Call_(bar, GetType(Control), "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, -40, 5, 0))
+            CallHidden(bar, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, -40, 5, 0))
             Assert.Equal(0, bar.Value)
-            Call_(bar, GetType(Control), "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, bar.Width \ 2, 5, 0))
+            CallHidden(bar, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, bar.Width \ 2, 5, 0))
             Assert.InRange(bar.Value, 120, 135)
-            Call_(bar, GetType(Control), "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, bar.Width \ 2, 5, 0))
+            CallHidden(bar, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, bar.Width \ 2, 5, 0))
             Dim released As Integer = bar.Value
-            Call_(bar, GetType(Control), "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, bar.Width + 40, 5, 0))
+            CallHidden(bar, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, bar.Width + 40, 5, 0))
             Assert.Equal(released, bar.Value)
             Assert.Equal(3, raised)
         End Using
@@ -49,7 +44,7 @@ Public Class ThemeControlsTests
             Dim b As New RoundedButtonControls.RoundedButton With {.Location = New Point(106, 0)}
             host.Controls.Add(a)
             host.Controls.Add(b)
-            Dim sides = Function() DirectCast(Call_(a, GetType(RoundedButtonControls.RoundedButton), "ControlSides"), Boolean())
+            Dim sides = Function() DirectCast(CallHidden(a, "ControlSides"), Boolean())
             Assert.Equal(New Boolean() {True, False, False, False}, sides())
             ' The corners toward the neighbour are drawn square, the others rounded.
             Using bmp As New Bitmap(a.Width, a.Height)

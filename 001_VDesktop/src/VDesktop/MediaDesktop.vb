@@ -144,7 +144,7 @@ Public Class MediaDesktop
         If mplayer.playState = WMPPlayState.wmppsPlaying Then
             main.CoolTrackBar1.Value = Math.Min(CInt(position * 1000), main.CoolTrackBar1.Maximum)
         End If
-        main.lbldurationmedia.Text = TimeSpan.FromSeconds(Math.Floor(position)).ToString() & " / " & TimeSpan.FromSeconds(Math.Floor(media.duration)).ToString()
+        main.lbldurationmedia.Text = TimeSpan.FromSeconds(Math.Floor(position)).ToString("m\:ss") & " / " & TimeSpan.FromSeconds(Math.Floor(media.duration)).ToString("m\:ss")
         main.lblresolution.Text = "Resolution: " & media.imageSourceWidth & "x" & media.imageSourceHeight
     End Sub
 
