@@ -1,7 +1,6 @@
 Imports System.IO
 Imports AppGlobals
 Imports NativeInterop
-Imports OpacityEffects
 Imports VDesktop
 
 ' The user32 stand-in (stubs/user32) reads its window list from the file named by USER32STUB_WINDOWS.
@@ -105,24 +104,5 @@ Public Class DesktopTests
         Assert.Equal(128, Alpha(DesktopIcons.FindIconList()))
         AppState.iconObject.SetTransparentIcon(255, False)
         Assert.Equal(255, Alpha(DesktopIcons.FindIconList()))
-    End Sub
-
-    <Fact>
-    Public Sub MainWindowFadesTo100WhenTheMouseLeavesAndBackTo255()
-        Using form As New Form()
-            form.Show()
-            Dim host As New EncoderHost(form.Handle)
-            host.Register()
-            Assert.Equal(255, host.GetOpacity())
-            host.SetOpacity(100, False)
-            Assert.Equal(100, Alpha(form.Handle))
-            Assert.Equal(100, host.GetFlag())
-            host.SetFlag(255, False)
-            Assert.Equal(255, host.GetOpacity())
-            host.SetOpacity(100, False)
-            host.FlushState()
-            Assert.Equal(255, host.GetOpacity())
-            Assert.True(form.Visible)
-        End Using
     End Sub
 End Class

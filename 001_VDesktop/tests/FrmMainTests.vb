@@ -156,6 +156,16 @@ Public Class FrmMainTests
     End Sub
 
     <Fact>
+    Public Sub WindowFadesWhenTheMouseLeavesAndComesBack()
+        Dim fade = CType(GetType(frmmain).GetField("HotKeyRegistrar", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Main), OpacityEffects.EncoderHost)
+        For Each inside In {False, True}
+            Cursor.Position = If(inside, Main.PointToScreen(New Point(20, 20)), New Point(Main.Left - 5, Main.Top - 5))
+            CallHidden(Main, "OnMouseHoverTick", Main.tmrdetectposmouse, EventArgs.Empty)
+            Assert.Equal(If(inside, 255, 100), CInt(fade.GetOpacity()))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub RunAtStartBoxWritesTheRunValue()
         Dim run = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run")
         Main.lblhighpriority.Text = "       Set high priority"

@@ -63,14 +63,15 @@ Public Class LicenseTests
         Using form As New VDesktop.frmenterkey()
             form.Show()
             form.txtKey.Text = ForgedKey(Settings.IDComputer)
-            ' Closes the refusal message if it is shown modally.
+            ' Closes the refusal message, which is shown modally.
+            Dim open As Form() = Application.OpenForms.Cast(Of Form).ToArray()
             Dim closer As New Timer With {.Interval = 300, .Enabled = True}
             AddHandler closer.Tick, Sub()
-                                        For Each other As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f IsNot form).ToList()
-                                            other.Close()
+                                        For Each message As Form In Application.OpenForms.Cast(Of Form).Except(open).ToList()
+                                            message.Close()
                                         Next
                                     End Sub
-            form.OnRegisterClick(form.btnRegister, EventArgs.Empty)
+            CallHidden(form.btnRegister, "OnClick", EventArgs.Empty)
             closer.Dispose()
             Assert.Equal(Settings.IDComputer, form.txtComputerId.Text)
             Assert.False(AppGlobals.AppState.tMPv3IUVej)

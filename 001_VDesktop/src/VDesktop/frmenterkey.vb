@@ -89,7 +89,7 @@ Public Class frmenterkey
     ''' Only a key signed for this computer's ID is saved as license.lic and unlocks the full
     ''' version; anything else is refused with a message and changes nothing.
     ''' </summary>
-    Friend Sub OnRegisterClick(sender As Object, e As EventArgs) Handles btnRegister.Click
+    Private Sub OnRegisterClick(sender As Object, e As EventArgs) Handles btnRegister.Click
         Dim key As String = txtKey.Text.Trim()
         Dim valid As Boolean
         Try
