@@ -94,6 +94,14 @@ Public Class FrmMainTests
                 Assert.False(File.Exists(Path.Combine(Folder, names.Last())))
                 Assert.Equal(names.Take(names.Length - 1), left)
                 Assert.Equal(left.Length - 1, Main.ListBox1.SelectedIndex)
+                ' The Del key deletes too; other keys delete nothing.
+                Dim other = left.Single(Function(n) n.StartsWith("fm_zz"))
+                Main.ListBox1.SelectedIndex = Array.IndexOf(left, other)
+                CallHidden(Main.ListBox1, "OnKeyDown", New KeyEventArgs(Keys.A))
+                Assert.Equal(left, Listed())
+                CallHidden(Main.ListBox1, "OnKeyDown", New KeyEventArgs(Keys.Delete))
+                Assert.False(File.Exists(Path.Combine(Folder, other)))
+                Assert.Equal(left.Where(Function(n) n <> other), Listed())
             End Sub)
     End Sub
 

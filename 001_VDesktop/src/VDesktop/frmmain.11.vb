@@ -29,6 +29,7 @@ Partial Public Class frmmain
         AddTextChangedHandler(TextBox1, New EventHandler(AddressOf OnIdleSecondsChanged))
         AddHandler ListBox1.MeasureItem, AddressOf OnMeasureVideoItem
         AddHandler ListBox1.DrawItem, AddressOf OnDrawVideoItem
+        AddHandler ListBox1.KeyDown, Sub(sender As Object, e As KeyEventArgs) If e.KeyCode = Keys.Delete Then DeleteSelectedVideo(sender, e)
         SetPlaybackMode(chkAutoStopVidWndCover, New CheckBoxControl.CheckedChangedHandler(AddressOf SaveAutoStopWndCoverSetting))
         SetPlaybackMode(chkautoplay, New CheckBoxControl.CheckedChangedHandler(AddressOf SaveAutoPlaySetting))
         SetPlaybackMode(chkautohide, New CheckBoxControl.CheckedChangedHandler(AddressOf SaveAutoHideSetting))
