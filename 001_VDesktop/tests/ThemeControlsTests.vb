@@ -54,6 +54,9 @@ Public Class ThemeControlsTests
             End Using
             b.Location = New Point(111, 40)
             Assert.Equal(New Boolean() {False, False, False, False}, sides())
+            ' In line but far apart is no neighbour.
+            b.Location = New Point(0, 150)
+            Assert.Equal(New Boolean() {False, False, False, False}, sides())
         End Using
     End Sub
 

@@ -13,6 +13,7 @@ namespace MyNamespace {
 
         private bool serviceDown = false;
         private bool restartExplore = false;
+        private readonly object launchLock = new object();
         public WindowsService () {
             InitializeComponent();
             base.ServiceName = WindowsServiceConfiguration.SERVICE_NAME;
@@ -24,10 +25,13 @@ namespace MyNamespace {
             try {
                 if (changeDescription.Reason == SessionChangeReason.SessionLogon) {
                     // Skipped while a launch is pending; that worker will still launch once for
-                    // whichever session it reaches.
-                    if(!restartExplore) {
-                        Thread thread = new Thread(WindowsServiceMain);
-                        thread.Start();
+                    // whichever session it reaches. The flag is checked and set under the lock.
+                    lock (launchLock) {
+                        if(!restartExplore) {
+                            restartExplore = true;
+                            Thread thread = new Thread(WindowsServiceMain);
+                            thread.Start();
+                        }
                     }
                 }
             }
@@ -37,6 +41,9 @@ namespace MyNamespace {
         }
         
         protected override void OnStart(String[] args) {
+            lock (launchLock) {
+                restartExplore = true;
+            }
             Thread thread = new Thread(WindowsServiceMain);
             thread.Start();
         }
@@ -49,9 +56,10 @@ namespace MyNamespace {
         private void RestartExplorer () {
             String explorerPath;
 
-            // A copy of Vdesktop.exe already running counts as done, so nothing is launched and
-            // the retry loop ends.
+            // A copy of Vdesktop.exe already running counts as done, so nothing is launched, the
+            // pending flag is cleared and the retry loop ends.
             if(checkRestart()) {
+                restartExplore = false;
                 return;
             }else {
                 // Set while a launch is in progress so that logons arriving meanwhile do not start
@@ -59,23 +67,28 @@ namespace MyNamespace {
                 restartExplore = true;
             }
             try {
-                ManagementClass processClass = new ManagementClass("Win32_Process");
-                bool explorerRun = false;
-                // Polls every second until any explorer.exe exists, and leaves early with the flag
-                // cleared if the service is stopping.
-                while (!explorerRun) {
-                    foreach (ManagementObject process in processClass.GetInstances()) {
-                        if (process["Name"].ToString().Trim().ToLower().Equals("explorer.exe")) {
-                            explorerRun = true;
-                            break;
+                using (ManagementClass processClass = new ManagementClass("Win32_Process")) {
+                    bool explorerRun = false;
+                    // Polls every second until any explorer.exe exists, and leaves early with the flag
+                    // cleared if the service is stopping.
+                    while (!explorerRun) {
+                        using (ManagementObjectCollection processes = processClass.GetInstances()) {
+                            foreach (ManagementObject process in processes) {
+                                using (process) {
+                                    if (process["Name"].ToString().Trim().ToLower().Equals("explorer.exe")) {
+                                        explorerRun = true;
+                                        break;
+                                    }
+                                }
+                            }
                         }
-                    }
-                    if (serviceDown) {
-                        restartExplore = false;
-                        return;
-                    }
-                    if(!explorerRun) {
-                        Thread.Sleep(TimeSpan.FromSeconds(1));
+                        if (serviceDown) {
+                            restartExplore = false;
+                            return;
+                        }
+                        if(!explorerRun) {
+                            Thread.Sleep(TimeSpan.FromSeconds(1));
+                        }
                     }
                 }
             }
@@ -121,10 +134,14 @@ namespace MyNamespace {
         
         private bool checkRestart() {
             try {
-                ManagementClass processClass = new ManagementClass("Win32_Process");
-                foreach (ManagementObject process in processClass.GetInstances()) {
-                    if (process["Name"].ToString().Trim().ToLower().Equals("vdesktop.exe")) {
-                        return true;
+                using (ManagementClass processClass = new ManagementClass("Win32_Process"))
+                using (ManagementObjectCollection processes = processClass.GetInstances()) {
+                    foreach (ManagementObject process in processes) {
+                        using (process) {
+                            if (process["Name"].ToString().Trim().ToLower().Equals("vdesktop.exe")) {
+                                return true;
+                            }
+                        }
                     }
                 }
             }

@@ -143,6 +143,27 @@ public class ServiceTests
         }
     }
 
+    // A failed launch leaves the pending flag set for its retry; a retry that finds Vdesktop.exe running
+    // must clear it, or every later logon is skipped.
+    [Fact]
+    public void RetryThatFindsVdesktopRunningClearsThePendingLaunch()
+    {
+        string dir = Path.Combine(Path.GetTempPath(), "vdesktopservice-test9-" + Guid.NewGuid().ToString("N"));
+        var service = new WindowsService();
+        FieldInfo pending = typeof(WindowsService).GetField("restartExplore", BindingFlags.Instance | BindingFlags.NonPublic);
+        pending.SetValue(service, true);
+        try
+        {
+            using (Named(dir, "Vdesktop.exe"))
+                typeof(WindowsService).GetMethod("WindowsServiceMain", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(service, null);
+            Assert.False((bool)pending.GetValue(service));
+        }
+        finally
+        {
+            Directory.Delete(dir, true);
+        }
+    }
+
     private static void RunService(string dir, Action whileRunning)
     {
         string lockFile = Path.Combine(dir, "service.lock");

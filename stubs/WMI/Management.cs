@@ -1,7 +1,9 @@
 // Stands in for WMI's Win32_Process class through System.Management (Mono's throws
 // NotImplementedException): lists the machine's processes from /proc under the names Windows gives
 // them, the executable's file name with ".exe"; a process of the Mono runtime is named after the
-// assembly it runs ("mono Vdesktop.exe" is "Vdesktop.exe").
+// assembly it runs ("mono Vdesktop.exe" is "Vdesktop.exe"). The listing is read at once and holds
+// no handle, so Dispose has nothing to release.
+using System.Collections;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
@@ -10,13 +12,13 @@ using System.Text;
 
 namespace System.Management
 {
-    public class ManagementClass
+    public class ManagementClass : IDisposable
     {
         private readonly string path;
 
         public ManagementClass(string path) { this.path = path; }
 
-        public ManagementObject[] GetInstances()
+        public ManagementObjectCollection GetInstances()
         {
             if (path != "Win32_Process")
                 throw new NotSupportedException("Invalid class " + path);
@@ -38,8 +40,10 @@ namespace System.Management
                     // The process ended while it was read.
                 }
             }
-            return processes.ToArray();
+            return new ManagementObjectCollection(processes);
         }
+
+        public void Dispose() { }
 
         private static string Name(string dir)
         {
@@ -59,7 +63,18 @@ namespace System.Management
         private static extern long readlink(string path, byte[] buffer, long size);
     }
 
-    public class ManagementObject
+    public class ManagementObjectCollection : IEnumerable, IDisposable
+    {
+        private readonly List<ManagementObject> objects;
+
+        internal ManagementObjectCollection(List<ManagementObject> objects) { this.objects = objects; }
+
+        public IEnumerator GetEnumerator() { return objects.GetEnumerator(); }
+
+        public void Dispose() { }
+    }
+
+    public class ManagementObject : IDisposable
     {
         private readonly string name;
 
@@ -74,5 +89,7 @@ namespace System.Management
                 return name;
             }
         }
+
+        public void Dispose() { }
     }
 }

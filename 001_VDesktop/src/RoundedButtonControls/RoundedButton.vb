@@ -46,15 +46,15 @@ Partial Friend Class RoundedButton
 #Region " Control Help : Rectangle Property , Sides Detector  "
 
     ''' <summary>
-    ''' Returns one flag per side where another RoundedButton sits exactly in line: 0 right, 1
-    ''' above, 2 left, 3 below. Parent must be set, since its Controls are read.
+    ''' Returns one flag per side where another RoundedButton touches or overlaps it exactly in
+    ''' line: 0 right, 1 above, 2 left, 3 below. Parent must be set, since its Controls are read.
     ''' </summary>
     Private Function ControlSides() As Boolean()
         Dim join(3) As Boolean
         For Each Q As Control In Parent.Controls
             If TypeOf Q Is RoundedButton Then
                 Dim Ctrl As RoundedButton = DirectCast(Q, RoundedButton)
-                If (Ctrl Is Me Or Not ControlRectangle.IntersectsWith(ControlRectangle)) Then Continue For
+                If (Ctrl Is Me Or Not ControlRectangle.IntersectsWith(Rectangle.Inflate(Ctrl.ControlRectangle, 1, 1))) Then Continue For
                 ' Atan2 yields a value in (-π, π], so id runs from -1 to 2. For a neighbour
                 ' straight above, the Left difference is 0 and the Top difference is positive,
                 ' giving id 0 and index 1.
@@ -151,41 +151,45 @@ Partial Friend Class RoundedButton
         G.PixelOffsetMode = PixelOffsetMode.HighQuality
         G.TextRenderingHint = TextRenderingHint.ClearTypeGridFit
         G.Clear(BackColor)
-        Select Case _state
-            Case RenderEnums.ButtonVisualState.Down
-                ' The rounded path is used only with ShowGlossEffect; otherwise the whole
-                ' rectangle is filled and no corner is rounded.
-                If ShowGlossEffect Then
-                    G.FillPath(New SolidBrush(_fillColor), path)
-                    ' An alpha of 20 darkens each channel by about 8%, so 200 becomes about 184.
-                    G.FillPath(New SolidBrush(Color.FromArgb(20, Color.Black)), path)
-                    G.DrawString(Text, Font, New SolidBrush(_textColor), rect, RenderResources.PaintBuffer.CenterFormat)
-                Else
-                    G.FillRectangle(New SolidBrush(_fillColor), rect)
-                    G.FillRectangle(New SolidBrush(Color.FromArgb(20, Color.Black)), rect)
-                    G.DrawString(Text, Font, New SolidBrush(_textColor), rect, RenderResources.PaintBuffer.CenterFormat)
-                End If
-            Case RenderEnums.ButtonVisualState.Out
-                If ShowGlossEffect Then
-                    G.FillPath(New SolidBrush(_fillColor), path)
-                    G.DrawString(Text, Font, New SolidBrush(_textColor), rect, RenderResources.PaintBuffer.CenterFormat)
-                Else
-                    G.FillRectangle(New SolidBrush(_fillColor), rect)
-                    G.DrawString(Text, Font, New SolidBrush(_textColor), rect, RenderResources.PaintBuffer.CenterFormat)
-                End If
-            Case RenderEnums.ButtonVisualState.Over
+        Using fill As New SolidBrush(_fillColor), textBrush As New SolidBrush(_textColor),
+              shade As New SolidBrush(Color.FromArgb(20, Color.Black)), light As New SolidBrush(Color.FromArgb(20, Color.White))
+            Select Case _state
+                Case RenderEnums.ButtonVisualState.Down
+                    ' The rounded path is used only with ShowGlossEffect; otherwise the whole
+                    ' rectangle is filled and no corner is rounded.
+                    If ShowGlossEffect Then
+                        G.FillPath(fill, path)
+                        ' An alpha of 20 darkens each channel by about 8%, so 200 becomes about 184.
+                        G.FillPath(shade, path)
+                        G.DrawString(Text, Font, textBrush, rect, RenderResources.PaintBuffer.CenterFormat)
+                    Else
+                        G.FillRectangle(fill, rect)
+                        G.FillRectangle(shade, rect)
+                        G.DrawString(Text, Font, textBrush, rect, RenderResources.PaintBuffer.CenterFormat)
+                    End If
+                Case RenderEnums.ButtonVisualState.Out
+                    If ShowGlossEffect Then
+                        G.FillPath(fill, path)
+                        G.DrawString(Text, Font, textBrush, rect, RenderResources.PaintBuffer.CenterFormat)
+                    Else
+                        G.FillRectangle(fill, rect)
+                        G.DrawString(Text, Font, textBrush, rect, RenderResources.PaintBuffer.CenterFormat)
+                    End If
+                Case RenderEnums.ButtonVisualState.Over
 
-                If ShowGlossEffect Then
-                    G.FillPath(New SolidBrush(_fillColor), path)
-                    ' A white overlay at alpha 20 lifts a channel of 200 to about 204.
-                    G.FillPath(New SolidBrush(Color.FromArgb(20, Color.White)), path)
-                    G.DrawString(Text, Font, New SolidBrush(_textColor), rect, RenderResources.PaintBuffer.CenterFormat)
-                Else
-                    G.FillRectangle(New SolidBrush(_fillColor), rect)
-                    G.FillRectangle(New SolidBrush(Color.FromArgb(20, Color.White)), rect)
-                    G.DrawString(Text, Font, New SolidBrush(_textColor), rect, RenderResources.PaintBuffer.CenterFormat)
-                End If
-        End Select
+                    If ShowGlossEffect Then
+                        G.FillPath(fill, path)
+                        ' A white overlay at alpha 20 lifts a channel of 200 to about 204.
+                        G.FillPath(light, path)
+                        G.DrawString(Text, Font, textBrush, rect, RenderResources.PaintBuffer.CenterFormat)
+                    Else
+                        G.FillRectangle(fill, rect)
+                        G.FillRectangle(light, rect)
+                        G.DrawString(Text, Font, textBrush, rect, RenderResources.PaintBuffer.CenterFormat)
+                    End If
+            End Select
+        End Using
+        path.Dispose()
         G = Nothing
         MyBase.OnPaint(e)
         ' The bitmap is drawn after its Graphics is released and is disposed only after the draw.

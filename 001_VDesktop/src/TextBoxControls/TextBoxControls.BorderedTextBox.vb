@@ -125,11 +125,11 @@ Namespace TextBoxControls
                 MyBase.Font = v
                 If TB IsNot Nothing Then
                     TB.Font = v
-                    TB.Location = New Point(3, 5)
+                    TB.Location = New Point(5, 5)
                 End If
 
                 If TB IsNot Nothing Then
-                    TB.Width = Me.Width - 6
+                    TB.Width = Me.Width - 10
                     If Not _Multiline Then Me.Height = TB.Height + 11
                 End If
             End Set
@@ -274,7 +274,9 @@ Namespace TextBoxControls
                 ' SetFieldBackColor do not invalidate, so a change appears on the next repaint.
                 TB.BackColor = _FieldBackColor
                 TB.ForeColor = _TextColor
-                .FillRectangle(New SolidBrush(_FieldBackColor), G1)
+                Using fill As New SolidBrush(_FieldBackColor)
+                    .FillRectangle(fill, G1)
+                End Using
             End With
             MyBase.OnPaint(e)
             RenderResources.PaintBuffer.BufferGraphics.Dispose()

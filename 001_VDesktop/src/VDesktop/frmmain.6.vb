@@ -148,10 +148,10 @@ Partial Public Class frmmain
             Dim attr As FileAttributes = File.GetAttributes(_tempfile)
             If (attr And FileAttributes.Directory) <> FileAttributes.Directory Then
                 Dim fileName As String = Path.GetFileName(_tempfile)
-                ' Mid is 1-based, so this takes the last four characters, e.g. "clip.mp4" (length
-                ' 8) gives Mid(name, 5) = ".mp4". The test is case-sensitive, so ".MP4" does not
-                ' match.
-                Dim token As String = Mid(fileName, fileName.Length - 3)
+                ' This takes the last four characters, e.g. "clip.mp4" gives ".mp4"; a shorter
+                ' name is taken whole and does not match. The test is case-sensitive, so ".MP4"
+                ' does not match.
+                Dim token As String = Strings.Right(fileName, 4)
                 If token = ".wmv" Or token = ".mp4" Then
                     If File.Exists(Application.StartupPath & "\" & fileName) Then Continue For
                     My.Computer.FileSystem.CopyFile(_tempfile, Application.StartupPath & "\" & fileName, FileIO.UIOption.AllDialogs)

@@ -59,7 +59,11 @@ Partial Public Class frmmain
                 e.Graphics.TextRenderingHint = System.Drawing.Text.TextRenderingHint.AntiAliasGridFit
 
                 Dim strrr As String = TITLE.Name + vbLf + TITLE.typefile
-                e.Graphics.DrawString(strrr, New Font(CustomFont.Font, 10), fontForeB, textrect)
+                Using itemFont As New Font(CustomFont.Font, 10)
+                    e.Graphics.DrawString(strrr, itemFont, fontForeB, textrect)
+                End Using
+                ' Only the brush made for an unselected item is this method's to release.
+                If (e.State And DrawItemState.Selected) <> DrawItemState.Selected Then fontForeB.Dispose()
                 e.DrawFocusRectangle()
             End If
         End If

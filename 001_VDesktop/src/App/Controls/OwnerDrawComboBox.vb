@@ -121,13 +121,19 @@ Friend Class OwnerDrawComboBox : Inherits ComboBox
             e.Graphics.InterpolationMode = InterpolationMode.HighQualityBicubic
 
             If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
-                e.Graphics.FillRectangle(New SolidBrush(_HighlightColor), e.Bounds)
+                Using fill As New SolidBrush(_HighlightColor)
+                    e.Graphics.FillRectangle(fill, e.Bounds)
+                End Using
             Else
-                e.Graphics.FillRectangle(New SolidBrush(_ItemColor), e.Bounds)
+                Using fill As New SolidBrush(_ItemColor)
+                    e.Graphics.FillRectangle(fill, e.Bounds)
+                End Using
             End If
 
-            e.Graphics.DrawString(Me.GetItemText(Me.Items(e.Index)), New Font("Segoe UI", 8), Brushes.White,
-            New Rectangle(e.Bounds.X + 2, e.Bounds.Y + 2, e.Bounds.Width, e.Bounds.Height))
+            Using itemFont As New Font("Segoe UI", 8)
+                e.Graphics.DrawString(Me.GetItemText(Me.Items(e.Index)), itemFont, Brushes.White,
+                New Rectangle(e.Bounds.X + 2, e.Bounds.Y + 2, e.Bounds.Width, e.Bounds.Height))
+            End Using
         End If
     End Sub
     Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
@@ -159,12 +165,16 @@ Friend Class OwnerDrawComboBox : Inherits ComboBox
         ActualDrawing.PixelOffsetMode = PixelOffsetMode.HighQuality
         ActualDrawing.TextRenderingHint = TextRenderingHint.ClearTypeGridFit
 
-        ActualDrawing.FillRectangle(New SolidBrush(_BaseColor), s)
+        Using fill As New SolidBrush(_BaseColor)
+            ActualDrawing.FillRectangle(fill, s)
+        End Using
 
         buttonPath.Reset()
         buttonPath.AddRectangle(buttonRect)
         ActualDrawing.SetClip(buttonPath)
-        ActualDrawing.FillRectangle(New SolidBrush(_ItemColor), buttonRect)
+        Using fill As New SolidBrush(_ItemColor)
+            ActualDrawing.FillRectangle(fill, buttonRect)
+        End Using
         ActualDrawing.ResetClip()
 
         ' These three white bars, 10 to 30 px from the right edge, form the menu glyph inside the
@@ -176,6 +186,8 @@ Friend Class OwnerDrawComboBox : Inherits ComboBox
         ' The drawing surface is released before its bitmap is copied to the screen. The bitmap
         ' itself stays alive until after the copy.
         RenderResources.PaintBuffer.Surface.Dispose()
+        buttonPath.Dispose()
+        secondPath.Dispose()
 
         e.Graphics.InterpolationMode = InterpolationMode.HighQualityBicubic
         e.Graphics.DrawImageUnscaled(RenderResources.PaintBuffer.Canvas, 0, 0)
