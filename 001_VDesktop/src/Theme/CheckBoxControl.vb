@@ -1,6 +1,6 @@
 Namespace VDesktop
     ''' <summary>
-    ''' A flat check box: a box in oDfXNHhGKa with a JIUXvGqPqa mark when checked, then Text. A
+    ''' A flat check box: a box in BaseColor with a CheckedColor mark when checked, then Text. A
     ''' click toggles Checked and calls the joined handler with the box; a change made by code
     ''' (Checked, SetChecked) calls no handler, as the settings are loaded into the boxes at start.
     ''' </summary>
@@ -9,16 +9,16 @@ Namespace VDesktop
 
         Public Delegate Sub CheckedChangedHandler(sender As Object)
 
-        Public Enum nUYp816yjW8KtWus2PT
-            Cg22VnP
+        Public Enum CheckBoxStyle
+            Flat
         End Enum
 
         Private _checked As Boolean
         Private _checkedChanged As CheckedChangedHandler
 
-        Public Property oDfXNHhGKa As Color
-        Public Property JIUXvGqPqa As Color
-        Public Property g07XmAJSyR As nUYp816yjW8KtWus2PT
+        Public Property BaseColor As Color
+        Public Property CheckedColor As Color
+        Public Property Style As CheckBoxStyle
 
         Public Property Checked As Boolean
             Get
@@ -30,10 +30,6 @@ Namespace VDesktop
                 Invalidate()
             End Set
         End Property
-
-        Public Sub tkWXCBJuET(ByVal value As Boolean)
-            Checked = value
-        End Sub
 
         Public Function IsChecked() As Boolean
             Return Checked
@@ -73,7 +69,7 @@ Namespace VDesktop
             Dim box As Integer = Math.Min(14, Height - 2)
             Dim boxRect As New Rectangle(1, (Height - box) \ 2, box, box)
             G.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
-            Using face As New SolidBrush(oDfXNHhGKa), mark As New Pen(JIUXvGqPqa, 2), text As New SolidBrush(ForeColor), fmt As New StringFormat With {.LineAlignment = StringAlignment.Center}
+            Using face As New SolidBrush(BaseColor), mark As New Pen(CheckedColor, 2), text As New SolidBrush(ForeColor), fmt As New StringFormat With {.LineAlignment = StringAlignment.Center}
                 G.FillRectangle(face, boxRect)
                 If _checked Then
                     G.DrawLines(mark, New PointF() {

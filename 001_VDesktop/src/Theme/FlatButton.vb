@@ -1,16 +1,16 @@
 Namespace VDesktop
     ''' <summary>
-    ''' A flat button: its face (CA4C5hlJrx) lightens under the mouse and darkens while pressed,
-    ''' with Text centred in kdiCXltBrF. DaQCmS8iOT rounds the corners.
+    ''' A flat button: its face (BaseColor) lightens under the mouse and darkens while pressed,
+    ''' with Text centred in TextColor. Rounded rounds the corners.
     ''' </summary>
     Public Class FlatButton
         Inherits Control
 
         Private _state As MouseState
 
-        Public Property CA4C5hlJrx As Color
-        Public Property DaQCmS8iOT As Boolean
-        Public Property kdiCXltBrF As Color
+        Public Property BaseColor As Color
+        Public Property Rounded As Boolean
+        Public Property TextColor As Color
 
         Sub New()
             MyBase.New()
@@ -48,8 +48,8 @@ Namespace VDesktop
         Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
             Dim G As Graphics = e.Graphics
             G.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
-            Using path As Drawing2D.GraphicsPath = RenderResources.PaintBuffer.CreateRoundedPath(0, 0, Width - 1, Height - 1, 0.2F, DaQCmS8iOT, DaQCmS8iOT, DaQCmS8iOT, DaQCmS8iOT),
-                  face As New SolidBrush(CA4C5hlJrx), text As New SolidBrush(kdiCXltBrF)
+            Using path As Drawing2D.GraphicsPath = RenderResources.PaintBuffer.CreateRoundedPath(0, 0, Width - 1, Height - 1, 0.2F, Rounded, Rounded, Rounded, Rounded),
+                  face As New SolidBrush(BaseColor), text As New SolidBrush(TextColor)
                 G.FillPath(face, path)
                 Select Case _state
                     Case MouseState.Over

@@ -1,17 +1,17 @@
 Namespace VDesktop
     ''' <summary>
-    ''' A panel whose body (okfAKE7sYX) sits inside a two-pixel frame of BackColor. With
-    ''' DETAxjEY40(True) its Text is drawn at the top of the body.
+    ''' A panel whose body (BaseColor) sits inside a two-pixel frame of BackColor. With
+    ''' SetShowText(True) its Text is drawn at the top of the body.
     ''' </summary>
     Public Class FlatGroupBox
         Inherits ContainerControl
 
-        Private _DETAxjEY40 As Boolean
+        Private _showText As Boolean
 
-        Public Property okfAKE7sYX As Color
+        Public Property BaseColor As Color
 
-        Public Sub DETAxjEY40(ByVal value As Boolean)
-            _DETAxjEY40 = value
+        Public Sub SetShowText(ByVal value As Boolean)
+            _showText = value
             Invalidate()
         End Sub
 
@@ -26,9 +26,9 @@ Namespace VDesktop
         End Sub
 
         Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
-            Using body As New SolidBrush(okfAKE7sYX), text As New SolidBrush(ForeColor)
+            Using body As New SolidBrush(BaseColor), text As New SolidBrush(ForeColor)
                 e.Graphics.FillRectangle(body, 2, 2, Width - 4, Height - 4)
-                If _DETAxjEY40 Then e.Graphics.DrawString(Me.Text, Font, text, 8, 6)
+                If _showText Then e.Graphics.DrawString(Me.Text, Font, text, 8, 6)
             End Using
             MyBase.OnPaint(e)
         End Sub

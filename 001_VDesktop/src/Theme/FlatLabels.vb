@@ -1,13 +1,13 @@
 Namespace VDesktop
     ''' <summary>
-    ''' Static text on a flat face: GDnCbiLmx4 fills the background and the Text wraps inside the
-    ''' control in MV9CsUJSDQ.
+    ''' Static text on a flat face: BaseColor fills the background and the Text wraps inside the
+    ''' control in TextColor.
     ''' </summary>
     Public Class FlatStaticText
         Inherits Control
 
-        Public Property GDnCbiLmx4 As Color
-        Public Property MV9CsUJSDQ As Color
+        Public Property BaseColor As Color
+        Public Property TextColor As Color
 
         Sub New()
             MyBase.New()
@@ -20,7 +20,7 @@ Namespace VDesktop
         End Sub
 
         Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
-            Using face As New SolidBrush(GDnCbiLmx4), text As New SolidBrush(MV9CsUJSDQ)
+            Using face As New SolidBrush(BaseColor), text As New SolidBrush(TextColor)
                 e.Graphics.FillRectangle(face, ClientRectangle)
                 e.Graphics.DrawString(Me.Text, Font, text, New RectangleF(0, 0, Width, Height), RenderResources.PaintBuffer.TextFormat)
             End Using

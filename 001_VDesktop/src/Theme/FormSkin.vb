@@ -8,10 +8,10 @@ Namespace VDesktop
 
         Private Const HeaderHeight As Integer = 50
 
-        Public Property ajv5POlsOC As Color
-        Public Property S9s5cmmMy2 As Color
-        Public Property xM656BZTjf As Color
-        Public Property hDV5sXI5lQ As Color
+        Public Property BaseColor As Color
+        Public Property BorderColor As Color
+        Public Property TextColor As Color
+        Public Property HeaderColor As Color
 
         Sub New()
             MyBase.New()
@@ -20,7 +20,7 @@ Namespace VDesktop
 
         Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
             Dim G As Graphics = e.Graphics
-            Using body As New SolidBrush(ajv5POlsOC), header As New SolidBrush(hDV5sXI5lQ), title As New SolidBrush(xM656BZTjf), border As New Pen(S9s5cmmMy2),
+            Using body As New SolidBrush(BaseColor), header As New SolidBrush(HeaderColor), title As New SolidBrush(TextColor), border As New Pen(BorderColor),
                   fmt As New StringFormat With {.LineAlignment = StringAlignment.Center}
                 G.FillRectangle(body, 0, HeaderHeight, Width, Height - HeaderHeight)
                 G.FillRectangle(header, 0, 0, Width, HeaderHeight)

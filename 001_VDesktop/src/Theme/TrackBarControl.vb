@@ -1,15 +1,15 @@
 Namespace VDesktop
     ''' <summary>
-    ''' A flat slider: a groove in bw6mTo5DqT, filled up to Value in JOOm1fkKoE, and a round
+    ''' A flat slider: a groove in BaseColor, filled up to Value in SliderColor, and a round
     ''' thumb. Pressing or dragging moves Value to the mouse, kept within minimum..maximum;
-    ''' every change of Value raises ValueChanged. With cX9mcE23Ra(True) the value is written
+    ''' every change of Value raises ValueChanged. With SetShowValue(True) the value is written
     ''' at the right end.
     ''' </summary>
     Public Class TrackBarControl
         Inherits Control
 
-        Public Enum fm7V3n6DIwpxR0rbuuO
-            Hb3CB6n
+        Public Enum TrackStyle
+            Flat
         End Enum
 
         Public Event ValueChanged(sender As Object)
@@ -19,12 +19,12 @@ Namespace VDesktop
         Private _minimum As Integer
         Private _maximum As Integer = 100
         Private _value As Integer
-        Private _cX9mcE23Ra As Boolean
-        Private _mr9mmgReVk As fm7V3n6DIwpxR0rbuuO
+        Private _showValue As Boolean
+        Private _trackStyle As TrackStyle
         Private _dragging As Boolean
 
-        Public Property bw6mTo5DqT As Color
-        Public Property JOOm1fkKoE As Color
+        Public Property BaseColor As Color
+        Public Property SliderColor As Color
 
         Public Property Value As Integer
             Get
@@ -39,29 +39,25 @@ Namespace VDesktop
             End Set
         End Property
 
-        Public Sub YIRmsajvLx(ByVal v As Integer)
+        Public Sub SetMaximum(ByVal v As Integer)
             _maximum = v
             Value = _value
             Invalidate()
         End Sub
 
-        Public Sub fx2mbNkQ6D(ByVal v As Integer)
+        Public Sub SetMinimum(ByVal v As Integer)
             _minimum = v
             Value = _value
             Invalidate()
         End Sub
 
-        Public Sub kHRmPE46lb(ByVal v As Integer)
-            Value = v
-        End Sub
-
-        Public Sub cX9mcE23Ra(ByVal v As Boolean)
-            _cX9mcE23Ra = v
+        Public Sub SetShowValue(ByVal v As Boolean)
+            _showValue = v
             Invalidate()
         End Sub
 
-        Public Sub mr9mmgReVk(ByVal v As fm7V3n6DIwpxR0rbuuO)
-            _mr9mmgReVk = v
+        Public Sub SetTrackStyle(ByVal v As TrackStyle)
+            _trackStyle = v
             Invalidate()
         End Sub
 
@@ -72,7 +68,7 @@ Namespace VDesktop
 
         Private ReadOnly Property TrackWidth As Integer
             Get
-                Return Math.Max(1, Width - ThumbSize - If(_cX9mcE23Ra, ValueWidth, 0))
+                Return Math.Max(1, Width - ThumbSize - If(_showValue, ValueWidth, 0))
             End Get
         End Property
 
@@ -104,12 +100,12 @@ Namespace VDesktop
             Dim half As Integer = ThumbSize \ 2
             Dim x As Integer = half + If(_maximum > _minimum, CInt((_value - _minimum) * TrackWidth / (_maximum - _minimum)), 0)
             Dim y As Integer = Height \ 2
-            Using groove As New SolidBrush(bw6mTo5DqT), fill As New SolidBrush(JOOm1fkKoE), ring As New Pen(bw6mTo5DqT, 2), text As New SolidBrush(ForeColor)
+            Using groove As New SolidBrush(BaseColor), fill As New SolidBrush(SliderColor), ring As New Pen(BaseColor, 2), text As New SolidBrush(ForeColor)
                 G.FillRectangle(groove, half, y - 3, TrackWidth, 6)
                 G.FillRectangle(fill, half, y - 3, x - half, 6)
                 G.FillEllipse(fill, x - half, y - half, ThumbSize, ThumbSize)
                 G.DrawEllipse(ring, x - half + 1, y - half + 1, ThumbSize - 2, ThumbSize - 2)
-                If _cX9mcE23Ra Then G.DrawString(_value.ToString(), Font, text, New RectangleF(Width - ValueWidth, 0, ValueWidth, Height), RenderResources.PaintBuffer.CenterFormat)
+                If _showValue Then G.DrawString(_value.ToString(), Font, text, New RectangleF(Width - ValueWidth, 0, ValueWidth, Height), RenderResources.PaintBuffer.CenterFormat)
             End Using
             MyBase.OnPaint(e)
         End Sub

@@ -125,8 +125,8 @@ Partial Public Class frmmain
         'FormSkin1
         '
         Me.FormSkin1.BackColor = System.Drawing.Color.FromArgb(CType(CType(53, Byte), Integer), CType(CType(58, Byte), Integer), CType(CType(60, Byte), Integer))
-        Me.FormSkin1.ajv5POlsOC = System.Drawing.Color.Transparent
-        Me.FormSkin1.S9s5cmmMy2 = System.Drawing.Color.Firebrick
+        Me.FormSkin1.BaseColor = System.Drawing.Color.Transparent
+        Me.FormSkin1.BorderColor = System.Drawing.Color.Firebrick
         Me.FormSkin1.Controls.Add(Me.GroupAddNew)
         Me.FormSkin1.Controls.Add(Me.GroupSetting)
         Me.FormSkin1.Controls.Add(Me.FlatButton4)
@@ -139,9 +139,9 @@ Partial Public Class frmmain
         Me.FormSkin1.Controls.Add(Me.btnAddNew)
         Me.FormSkin1.Controls.Add(Me.btnSetting)
         Me.FormSkin1.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.FormSkin1.xM656BZTjf = System.Drawing.Color.BlanchedAlmond
+        Me.FormSkin1.TextColor = System.Drawing.Color.BlanchedAlmond
         Me.FormSkin1.Font = New System.Drawing.Font("Segoe UI", 12.0!)
-        Me.FormSkin1.hDV5sXI5lQ = System.Drawing.Color.FromArgb(CType(CType(53, Byte), Integer), CType(CType(58, Byte), Integer), CType(CType(60, Byte), Integer))
+        Me.FormSkin1.HeaderColor = System.Drawing.Color.FromArgb(CType(CType(53, Byte), Integer), CType(CType(58, Byte), Integer), CType(CType(60, Byte), Integer))
         Me.FormSkin1.Location = New System.Drawing.Point(0, 0)
         Me.FormSkin1.Name = "FormSkin1"
         Me.FormSkin1.Size = New System.Drawing.Size(757, 461)
@@ -150,7 +150,7 @@ Partial Public Class frmmain
         'GroupAddNew
         '
         Me.GroupAddNew.BackColor = System.Drawing.Color.SteelBlue
-        Me.GroupAddNew.okfAKE7sYX = System.Drawing.Color.FromArgb(CType(CType(200, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(220, Byte), Integer))
+        Me.GroupAddNew.BaseColor = System.Drawing.Color.FromArgb(CType(CType(200, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(220, Byte), Integer))
         Me.GroupAddNew.Controls.Add(Me.FlatStaticText4)
         Me.GroupAddNew.Controls.Add(Me.FlatStaticText3)
         Me.GroupAddNew.Controls.Add(Me.FlatStaticText1)
@@ -168,7 +168,7 @@ Partial Public Class frmmain
         Me.GroupAddNew.Font = New System.Drawing.Font("Segoe UI", 10.0!)
         Me.GroupAddNew.Location = New System.Drawing.Point(200, 89)
         Me.GroupAddNew.Name = "GroupAddNew"
-        Me.GroupAddNew.DETAxjEY40(False)
+        Me.GroupAddNew.SetShowText(False)
         Me.GroupAddNew.Size = New System.Drawing.Size(580, 456)
         Me.GroupAddNew.TabIndex = 34
         Me.GroupAddNew.Text = "GroupAddNew"
@@ -177,19 +177,19 @@ Partial Public Class frmmain
         'FlatStaticText4
         '
         Me.FlatStaticText4.BackColor = System.Drawing.Color.Transparent
-        Me.FlatStaticText4.GDnCbiLmx4 = System.Drawing.Color.FromArgb(CType(CType(200, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(220, Byte), Integer))
+        Me.FlatStaticText4.BaseColor = System.Drawing.Color.FromArgb(CType(CType(200, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(220, Byte), Integer))
         Me.FlatStaticText4.Font = New System.Drawing.Font("Segoe UI", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(163, Byte))
         Me.FlatStaticText4.Location = New System.Drawing.Point(55, 146)
         Me.FlatStaticText4.Name = "FlatStaticText4"
         Me.FlatStaticText4.Size = New System.Drawing.Size(104, 24)
         Me.FlatStaticText4.TabIndex = 90
         Me.FlatStaticText4.Text = "a. Settings"
-        Me.FlatStaticText4.MV9CsUJSDQ = System.Drawing.Color.Black
+        Me.FlatStaticText4.TextColor = System.Drawing.Color.Black
         '
         'FlatStaticText3
         '
         Me.FlatStaticText3.BackColor = System.Drawing.Color.Transparent
-        Me.FlatStaticText3.GDnCbiLmx4 = System.Drawing.Color.FromArgb(CType(CType(200, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(220, Byte), Integer))
+        Me.FlatStaticText3.BaseColor = System.Drawing.Color.FromArgb(CType(CType(200, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(220, Byte), Integer))
         Me.FlatStaticText3.Font = New System.Drawing.Font("Segoe UI", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(163, Byte))
         Me.FlatStaticText3.Location = New System.Drawing.Point(27, 100)
         Me.FlatStaticText3.Name = "FlatStaticText3"
@@ -197,47 +197,47 @@ Partial Public Class frmmain
         Me.FlatStaticText3.TabIndex = 89
         Me.FlatStaticText3.Text = "2. Screen Recorder - help you achieve the best quality recordings when capture yo" & _
             "utube 1080p30fps from browser "
-        Me.FlatStaticText3.MV9CsUJSDQ = System.Drawing.Color.Black
+        Me.FlatStaticText3.TextColor = System.Drawing.Color.Black
         '
         'FlatStaticText1
         '
         Me.FlatStaticText1.BackColor = System.Drawing.Color.Transparent
-        Me.FlatStaticText1.GDnCbiLmx4 = System.Drawing.Color.FromArgb(CType(CType(200, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(220, Byte), Integer))
+        Me.FlatStaticText1.BaseColor = System.Drawing.Color.FromArgb(CType(CType(200, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(220, Byte), Integer))
         Me.FlatStaticText1.Font = New System.Drawing.Font("Segoe UI", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(163, Byte))
         Me.FlatStaticText1.Location = New System.Drawing.Point(24, 40)
         Me.FlatStaticText1.Name = "FlatStaticText1"
         Me.FlatStaticText1.Size = New System.Drawing.Size(104, 24)
         Me.FlatStaticText1.TabIndex = 87
         Me.FlatStaticText1.Text = "1. local video"
-        Me.FlatStaticText1.MV9CsUJSDQ = System.Drawing.Color.Black
+        Me.FlatStaticText1.TextColor = System.Drawing.Color.Black
         '
         'btnStartRec
         '
         Me.btnStartRec.BackColor = System.Drawing.Color.Transparent
-        Me.btnStartRec.CA4C5hlJrx = System.Drawing.Color.LightCoral
+        Me.btnStartRec.BaseColor = System.Drawing.Color.LightCoral
         Me.btnStartRec.Cursor = System.Windows.Forms.Cursors.Hand
         Me.btnStartRec.Font = New System.Drawing.Font("Segoe UI", 12.0!)
         Me.btnStartRec.Location = New System.Drawing.Point(263, 210)
         Me.btnStartRec.Name = "btnStartRec"
-        Me.btnStartRec.DaQCmS8iOT = False
+        Me.btnStartRec.Rounded = False
         Me.btnStartRec.Size = New System.Drawing.Size(118, 24)
         Me.btnStartRec.TabIndex = 85
         Me.btnStartRec.Text = "Open Recorder"
-        Me.btnStartRec.kdiCXltBrF = System.Drawing.Color.FromArgb(CType(CType(50, Byte), Integer), CType(CType(50, Byte), Integer), CType(CType(50, Byte), Integer))
+        Me.btnStartRec.TextColor = System.Drawing.Color.FromArgb(CType(CType(50, Byte), Integer), CType(CType(50, Byte), Integer), CType(CType(50, Byte), Integer))
         '
         'btnOpenFolder
         '
         Me.btnOpenFolder.BackColor = System.Drawing.Color.Transparent
-        Me.btnOpenFolder.CA4C5hlJrx = System.Drawing.Color.LightCoral
+        Me.btnOpenFolder.BaseColor = System.Drawing.Color.LightCoral
         Me.btnOpenFolder.Cursor = System.Windows.Forms.Cursors.Hand
         Me.btnOpenFolder.Font = New System.Drawing.Font("Segoe UI", 12.0!)
         Me.btnOpenFolder.Location = New System.Drawing.Point(398, 61)
         Me.btnOpenFolder.Name = "btnOpenFolder"
-        Me.btnOpenFolder.DaQCmS8iOT = False
+        Me.btnOpenFolder.Rounded = False
         Me.btnOpenFolder.Size = New System.Drawing.Size(133, 24)
         Me.btnOpenFolder.TabIndex = 84
         Me.btnOpenFolder.Text = "mở thư mục.."
-        Me.btnOpenFolder.kdiCXltBrF = System.Drawing.Color.FromArgb(CType(CType(50, Byte), Integer), CType(CType(50, Byte), Integer), CType(CType(50, Byte), Integer))
+        Me.btnOpenFolder.TextColor = System.Drawing.Color.FromArgb(CType(CType(50, Byte), Integer), CType(CType(50, Byte), Integer), CType(CType(50, Byte), Integer))
         '
         'txtBitratevideo
         '
@@ -260,14 +260,14 @@ Partial Public Class frmmain
         'chkShowcursor
         '
         Me.chkShowcursor.BackColor = System.Drawing.Color.FromArgb(CType(CType(200, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(220, Byte), Integer))
-        Me.chkShowcursor.oDfXNHhGKa = System.Drawing.Color.DarkKhaki
-        Me.chkShowcursor.JIUXvGqPqa = System.Drawing.Color.DarkGreen
-        Me.chkShowcursor.tkWXCBJuET(False)
+        Me.chkShowcursor.BaseColor = System.Drawing.Color.DarkKhaki
+        Me.chkShowcursor.CheckedColor = System.Drawing.Color.DarkGreen
+        Me.chkShowcursor.SetChecked(False)
         Me.chkShowcursor.Cursor = System.Windows.Forms.Cursors.Hand
         Me.chkShowcursor.Font = New System.Drawing.Font("Segoe UI Semibold", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(163, Byte))
         Me.chkShowcursor.Location = New System.Drawing.Point(458, 179)
         Me.chkShowcursor.Name = "chkShowcursor"
-        Me.chkShowcursor.g07XmAJSyR = CheckBoxControl.nUYp816yjW8KtWus2PT.Cg22VnP
+        Me.chkShowcursor.Style = CheckBoxControl.CheckBoxStyle.Flat
         Me.chkShowcursor.Size = New System.Drawing.Size(103, 22)
         Me.chkShowcursor.TabIndex = 67
         Me.chkShowcursor.Text = "show cursor"
@@ -301,57 +301,57 @@ Partial Public Class frmmain
         'FlatButton5
         '
         Me.FlatButton5.BackColor = System.Drawing.Color.Transparent
-        Me.FlatButton5.CA4C5hlJrx = System.Drawing.SystemColors.Control
+        Me.FlatButton5.BaseColor = System.Drawing.SystemColors.Control
         Me.FlatButton5.Cursor = System.Windows.Forms.Cursors.Hand
         Me.FlatButton5.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Bold)
         Me.FlatButton5.Location = New System.Drawing.Point(134, 43)
         Me.FlatButton5.Name = "FlatButton5"
-        Me.FlatButton5.DaQCmS8iOT = False
+        Me.FlatButton5.Rounded = False
         Me.FlatButton5.Size = New System.Drawing.Size(18, 15)
         Me.FlatButton5.TabIndex = 55
         Me.FlatButton5.Text = "i"
-        Me.FlatButton5.kdiCXltBrF = System.Drawing.Color.Green
+        Me.FlatButton5.TextColor = System.Drawing.Color.Green
         '
         'FlatStaticText2
         '
         Me.FlatStaticText2.BackColor = System.Drawing.Color.Transparent
-        Me.FlatStaticText2.GDnCbiLmx4 = System.Drawing.Color.FromArgb(CType(CType(200, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(220, Byte), Integer))
+        Me.FlatStaticText2.BaseColor = System.Drawing.Color.FromArgb(CType(CType(200, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(220, Byte), Integer))
         Me.FlatStaticText2.Font = New System.Drawing.Font("Segoe UI", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(163, Byte))
         Me.FlatStaticText2.Location = New System.Drawing.Point(55, 63)
         Me.FlatStaticText2.Name = "FlatStaticText2"
         Me.FlatStaticText2.Size = New System.Drawing.Size(354, 39)
         Me.FlatStaticText2.TabIndex = 88
         Me.FlatStaticText2.Text = "Copy tập tin video (wmv) vào thư mục chương trình."
-        Me.FlatStaticText2.MV9CsUJSDQ = System.Drawing.Color.Black
+        Me.FlatStaticText2.TextColor = System.Drawing.Color.Black
         '
         'FlatStaticText5
         '
         Me.FlatStaticText5.BackColor = System.Drawing.Color.Transparent
-        Me.FlatStaticText5.GDnCbiLmx4 = System.Drawing.Color.FromArgb(CType(CType(200, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(220, Byte), Integer))
+        Me.FlatStaticText5.BaseColor = System.Drawing.Color.FromArgb(CType(CType(200, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(220, Byte), Integer))
         Me.FlatStaticText5.Font = New System.Drawing.Font("Segoe UI", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(163, Byte))
         Me.FlatStaticText5.Location = New System.Drawing.Point(62, 179)
         Me.FlatStaticText5.Name = "FlatStaticText5"
         Me.FlatStaticText5.Size = New System.Drawing.Size(377, 24)
         Me.FlatStaticText5.TabIndex = 91
         Me.FlatStaticText5.Text = "Bitrate video (kbps)                   frames/second"
-        Me.FlatStaticText5.MV9CsUJSDQ = System.Drawing.Color.Black
+        Me.FlatStaticText5.TextColor = System.Drawing.Color.Black
         '
         'FlatStaticText6
         '
         Me.FlatStaticText6.BackColor = System.Drawing.Color.Transparent
-        Me.FlatStaticText6.GDnCbiLmx4 = System.Drawing.Color.FromArgb(CType(CType(200, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(220, Byte), Integer))
+        Me.FlatStaticText6.BaseColor = System.Drawing.Color.FromArgb(CType(CType(200, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(220, Byte), Integer))
         Me.FlatStaticText6.Font = New System.Drawing.Font("Segoe UI", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(163, Byte))
         Me.FlatStaticText6.Location = New System.Drawing.Point(55, 210)
         Me.FlatStaticText6.Name = "FlatStaticText6"
         Me.FlatStaticText6.Size = New System.Drawing.Size(220, 24)
         Me.FlatStaticText6.TabIndex = 92
         Me.FlatStaticText6.Text = "b. Start recorder with settings: "
-        Me.FlatStaticText6.MV9CsUJSDQ = System.Drawing.Color.Black
+        Me.FlatStaticText6.TextColor = System.Drawing.Color.Black
         '
         'GroupSetting
         '
         Me.GroupSetting.BackColor = System.Drawing.Color.Sienna
-        Me.GroupSetting.okfAKE7sYX = System.Drawing.Color.FromArgb(CType(CType(200, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(220, Byte), Integer))
+        Me.GroupSetting.BaseColor = System.Drawing.Color.FromArgb(CType(CType(200, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(220, Byte), Integer))
         Me.GroupSetting.Controls.Add(Me.btntooltipHighPriority)
         Me.GroupSetting.Controls.Add(Me.Label3)
         Me.GroupSetting.Controls.Add(Me.Label9)
@@ -374,7 +374,7 @@ Partial Public Class frmmain
         Me.GroupSetting.Font = New System.Drawing.Font("Segoe UI", 10.0!)
         Me.GroupSetting.Location = New System.Drawing.Point(59, 126)
         Me.GroupSetting.Name = "GroupSetting"
-        Me.GroupSetting.DETAxjEY40(False)
+        Me.GroupSetting.SetShowText(False)
         Me.GroupSetting.Size = New System.Drawing.Size(580, 456)
         Me.GroupSetting.TabIndex = 38
         Me.GroupSetting.Visible = False
@@ -382,16 +382,16 @@ Partial Public Class frmmain
         'btntooltipHighPriority
         '
         Me.btntooltipHighPriority.BackColor = System.Drawing.Color.Transparent
-        Me.btntooltipHighPriority.CA4C5hlJrx = System.Drawing.SystemColors.Control
+        Me.btntooltipHighPriority.BaseColor = System.Drawing.SystemColors.Control
         Me.btntooltipHighPriority.Cursor = System.Windows.Forms.Cursors.Hand
         Me.btntooltipHighPriority.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Bold)
         Me.btntooltipHighPriority.Location = New System.Drawing.Point(520, 188)
         Me.btntooltipHighPriority.Name = "btntooltipHighPriority"
-        Me.btntooltipHighPriority.DaQCmS8iOT = False
+        Me.btntooltipHighPriority.Rounded = False
         Me.btntooltipHighPriority.Size = New System.Drawing.Size(18, 15)
         Me.btntooltipHighPriority.TabIndex = 68
         Me.btntooltipHighPriority.Text = "i"
-        Me.btntooltipHighPriority.kdiCXltBrF = System.Drawing.Color.Green
+        Me.btntooltipHighPriority.TextColor = System.Drawing.Color.Green
         '
         'Label3
         '
@@ -455,16 +455,16 @@ Partial Public Class frmmain
         'FlatButton1
         '
         Me.FlatButton1.BackColor = System.Drawing.Color.Transparent
-        Me.FlatButton1.CA4C5hlJrx = System.Drawing.SystemColors.Control
+        Me.FlatButton1.BaseColor = System.Drawing.SystemColors.Control
         Me.FlatButton1.Cursor = System.Windows.Forms.Cursors.Hand
         Me.FlatButton1.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Bold)
         Me.FlatButton1.Location = New System.Drawing.Point(334, 126)
         Me.FlatButton1.Name = "FlatButton1"
-        Me.FlatButton1.DaQCmS8iOT = False
+        Me.FlatButton1.Rounded = False
         Me.FlatButton1.Size = New System.Drawing.Size(18, 15)
         Me.FlatButton1.TabIndex = 54
         Me.FlatButton1.Text = "i"
-        Me.FlatButton1.kdiCXltBrF = System.Drawing.Color.Green
+        Me.FlatButton1.TextColor = System.Drawing.Color.Green
         '
         'FlatLabel1
         '
@@ -482,30 +482,30 @@ Partial Public Class frmmain
         'FlatTrackBar1
         '
         Me.FlatTrackBar1.BackColor = System.Drawing.Color.FromArgb(CType(CType(200, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(220, Byte), Integer))
-        Me.FlatTrackBar1.bw6mTo5DqT = System.Drawing.Color.FromArgb(CType(CType(23, Byte), Integer), CType(CType(148, Byte), Integer), CType(CType(92, Byte), Integer))
+        Me.FlatTrackBar1.BaseColor = System.Drawing.Color.FromArgb(CType(CType(23, Byte), Integer), CType(CType(148, Byte), Integer), CType(CType(92, Byte), Integer))
         Me.FlatTrackBar1.Location = New System.Drawing.Point(245, 271)
-        Me.FlatTrackBar1.YIRmsajvLx(255)
-        Me.FlatTrackBar1.fx2mbNkQ6D(0)
+        Me.FlatTrackBar1.SetMaximum(255)
+        Me.FlatTrackBar1.SetMinimum(0)
         Me.FlatTrackBar1.Name = "FlatTrackBar1"
-        Me.FlatTrackBar1.cX9mcE23Ra(False)
+        Me.FlatTrackBar1.SetShowValue(False)
         Me.FlatTrackBar1.Size = New System.Drawing.Size(166, 23)
-        Me.FlatTrackBar1.mr9mmgReVk(TrackBarControl.fm7V3n6DIwpxR0rbuuO.Hb3CB6n)
+        Me.FlatTrackBar1.SetTrackStyle(TrackBarControl.TrackStyle.Flat)
         Me.FlatTrackBar1.TabIndex = 49
         Me.FlatTrackBar1.Text = "FlatTrackBar1"
-        Me.FlatTrackBar1.JOOm1fkKoE = System.Drawing.Color.FromArgb(CType(CType(35, Byte), Integer), CType(CType(168, Byte), Integer), CType(CType(109, Byte), Integer))
-        Me.FlatTrackBar1.kHRmPE46lb(0)
+        Me.FlatTrackBar1.SliderColor = System.Drawing.Color.FromArgb(CType(CType(35, Byte), Integer), CType(CType(168, Byte), Integer), CType(CType(109, Byte), Integer))
+        Me.FlatTrackBar1.Value = 0
         '
         'chkTransparentIcon
         '
         Me.chkTransparentIcon.BackColor = System.Drawing.Color.FromArgb(CType(CType(200, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(220, Byte), Integer))
-        Me.chkTransparentIcon.oDfXNHhGKa = System.Drawing.Color.DarkKhaki
-        Me.chkTransparentIcon.JIUXvGqPqa = System.Drawing.Color.DarkGreen
-        Me.chkTransparentIcon.tkWXCBJuET(False)
+        Me.chkTransparentIcon.BaseColor = System.Drawing.Color.DarkKhaki
+        Me.chkTransparentIcon.CheckedColor = System.Drawing.Color.DarkGreen
+        Me.chkTransparentIcon.SetChecked(False)
         Me.chkTransparentIcon.Cursor = System.Windows.Forms.Cursors.Hand
         Me.chkTransparentIcon.Font = New System.Drawing.Font("Segoe UI Semibold", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(163, Byte))
         Me.chkTransparentIcon.Location = New System.Drawing.Point(14, 270)
         Me.chkTransparentIcon.Name = "chkTransparentIcon"
-        Me.chkTransparentIcon.g07XmAJSyR = CheckBoxControl.nUYp816yjW8KtWus2PT.Cg22VnP
+        Me.chkTransparentIcon.Style = CheckBoxControl.CheckBoxStyle.Flat
         Me.chkTransparentIcon.Size = New System.Drawing.Size(237, 22)
         Me.chkTransparentIcon.TabIndex = 48
         Me.chkTransparentIcon.Text = "Làm trong suốt các icon Desktop"
@@ -513,14 +513,14 @@ Partial Public Class frmmain
         'chkShowTrackbar
         '
         Me.chkShowTrackbar.BackColor = System.Drawing.Color.FromArgb(CType(CType(200, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(220, Byte), Integer))
-        Me.chkShowTrackbar.oDfXNHhGKa = System.Drawing.Color.DarkKhaki
-        Me.chkShowTrackbar.JIUXvGqPqa = System.Drawing.Color.DarkGreen
-        Me.chkShowTrackbar.tkWXCBJuET(False)
+        Me.chkShowTrackbar.BaseColor = System.Drawing.Color.DarkKhaki
+        Me.chkShowTrackbar.CheckedColor = System.Drawing.Color.DarkGreen
+        Me.chkShowTrackbar.SetChecked(False)
         Me.chkShowTrackbar.Cursor = System.Windows.Forms.Cursors.Hand
         Me.chkShowTrackbar.Font = New System.Drawing.Font("Segoe UI Semibold", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(163, Byte))
         Me.chkShowTrackbar.Location = New System.Drawing.Point(13, 238)
         Me.chkShowTrackbar.Name = "chkShowTrackbar"
-        Me.chkShowTrackbar.g07XmAJSyR = CheckBoxControl.nUYp816yjW8KtWus2PT.Cg22VnP
+        Me.chkShowTrackbar.Style = CheckBoxControl.CheckBoxStyle.Flat
         Me.chkShowTrackbar.Size = New System.Drawing.Size(208, 22)
         Me.chkShowTrackbar.TabIndex = 46
         Me.chkShowTrackbar.Text = "Hien  Trackbar video"
@@ -528,14 +528,14 @@ Partial Public Class frmmain
         'chkRun
         '
         Me.chkRun.BackColor = System.Drawing.Color.FromArgb(CType(CType(200, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(220, Byte), Integer))
-        Me.chkRun.oDfXNHhGKa = System.Drawing.Color.DarkKhaki
-        Me.chkRun.JIUXvGqPqa = System.Drawing.Color.DarkGreen
-        Me.chkRun.tkWXCBJuET(False)
+        Me.chkRun.BaseColor = System.Drawing.Color.DarkKhaki
+        Me.chkRun.CheckedColor = System.Drawing.Color.DarkGreen
+        Me.chkRun.SetChecked(False)
         Me.chkRun.Cursor = System.Windows.Forms.Cursors.Hand
         Me.chkRun.Font = New System.Drawing.Font("Segoe UI Semibold", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(163, Byte))
         Me.chkRun.Location = New System.Drawing.Point(13, 183)
         Me.chkRun.Name = "chkRun"
-        Me.chkRun.g07XmAJSyR = CheckBoxControl.nUYp816yjW8KtWus2PT.Cg22VnP
+        Me.chkRun.Style = CheckBoxControl.CheckBoxStyle.Flat
         Me.chkRun.Size = New System.Drawing.Size(308, 22)
         Me.chkRun.TabIndex = 45
         Me.chkRun.Text = "Tự động chạy chương trình khi  mở máy tính"
@@ -556,14 +556,14 @@ Partial Public Class frmmain
         'chkAutoStopVideo
         '
         Me.chkAutoStopVideo.BackColor = System.Drawing.Color.FromArgb(CType(CType(200, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(220, Byte), Integer))
-        Me.chkAutoStopVideo.oDfXNHhGKa = System.Drawing.Color.DarkKhaki
-        Me.chkAutoStopVideo.JIUXvGqPqa = System.Drawing.Color.DarkGreen
-        Me.chkAutoStopVideo.tkWXCBJuET(False)
+        Me.chkAutoStopVideo.BaseColor = System.Drawing.Color.DarkKhaki
+        Me.chkAutoStopVideo.CheckedColor = System.Drawing.Color.DarkGreen
+        Me.chkAutoStopVideo.SetChecked(False)
         Me.chkAutoStopVideo.Cursor = System.Windows.Forms.Cursors.Hand
         Me.chkAutoStopVideo.Font = New System.Drawing.Font("Segoe UI Semibold", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(163, Byte))
         Me.chkAutoStopVideo.Location = New System.Drawing.Point(13, 151)
         Me.chkAutoStopVideo.Name = "chkAutoStopVideo"
-        Me.chkAutoStopVideo.g07XmAJSyR = CheckBoxControl.nUYp816yjW8KtWus2PT.Cg22VnP
+        Me.chkAutoStopVideo.Style = CheckBoxControl.CheckBoxStyle.Flat
         Me.chkAutoStopVideo.Size = New System.Drawing.Size(553, 22)
         Me.chkAutoStopVideo.TabIndex = 44
         Me.chkAutoStopVideo.Text = "Automatically stop playing video after      sedconds idle system"
@@ -571,14 +571,14 @@ Partial Public Class frmmain
         'chkautohide
         '
         Me.chkautohide.BackColor = System.Drawing.Color.FromArgb(CType(CType(200, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(220, Byte), Integer))
-        Me.chkautohide.oDfXNHhGKa = System.Drawing.Color.DarkKhaki
-        Me.chkautohide.JIUXvGqPqa = System.Drawing.Color.DarkGreen
-        Me.chkautohide.tkWXCBJuET(False)
+        Me.chkautohide.BaseColor = System.Drawing.Color.DarkKhaki
+        Me.chkautohide.CheckedColor = System.Drawing.Color.DarkGreen
+        Me.chkautohide.SetChecked(False)
         Me.chkautohide.Cursor = System.Windows.Forms.Cursors.Hand
         Me.chkautohide.Font = New System.Drawing.Font("Segoe UI Semibold", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(163, Byte))
         Me.chkautohide.Location = New System.Drawing.Point(13, 123)
         Me.chkautohide.Name = "chkautohide"
-        Me.chkautohide.g07XmAJSyR = CheckBoxControl.nUYp816yjW8KtWus2PT.Cg22VnP
+        Me.chkautohide.Style = CheckBoxControl.CheckBoxStyle.Flat
         Me.chkautohide.Size = New System.Drawing.Size(334, 22)
         Me.chkautohide.TabIndex = 43
         Me.chkautohide.Text = "Tự động ẩn các icon desktop"
@@ -586,14 +586,14 @@ Partial Public Class frmmain
         'chkautoplay
         '
         Me.chkautoplay.BackColor = System.Drawing.Color.FromArgb(CType(CType(200, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(220, Byte), Integer))
-        Me.chkautoplay.oDfXNHhGKa = System.Drawing.Color.DarkKhaki
-        Me.chkautoplay.JIUXvGqPqa = System.Drawing.Color.DarkGreen
-        Me.chkautoplay.tkWXCBJuET(False)
+        Me.chkautoplay.BaseColor = System.Drawing.Color.DarkKhaki
+        Me.chkautoplay.CheckedColor = System.Drawing.Color.DarkGreen
+        Me.chkautoplay.SetChecked(False)
         Me.chkautoplay.Cursor = System.Windows.Forms.Cursors.Hand
         Me.chkautoplay.Font = New System.Drawing.Font("Segoe UI Semibold", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(163, Byte))
         Me.chkautoplay.Location = New System.Drawing.Point(13, 91)
         Me.chkautoplay.Name = "chkautoplay"
-        Me.chkautoplay.g07XmAJSyR = CheckBoxControl.nUYp816yjW8KtWus2PT.Cg22VnP
+        Me.chkautoplay.Style = CheckBoxControl.CheckBoxStyle.Flat
         Me.chkautoplay.Size = New System.Drawing.Size(553, 22)
         Me.chkautoplay.TabIndex = 41
         Me.chkautoplay.Text = "Phát video kế tiếp trong danh sách khi khởi động chương trình moi "
@@ -601,14 +601,14 @@ Partial Public Class frmmain
         'chkAutoStopVidWndCover
         '
         Me.chkAutoStopVidWndCover.BackColor = System.Drawing.Color.FromArgb(CType(CType(200, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(220, Byte), Integer))
-        Me.chkAutoStopVidWndCover.oDfXNHhGKa = System.Drawing.Color.DarkKhaki
-        Me.chkAutoStopVidWndCover.JIUXvGqPqa = System.Drawing.Color.DarkGreen
-        Me.chkAutoStopVidWndCover.tkWXCBJuET(False)
+        Me.chkAutoStopVidWndCover.BaseColor = System.Drawing.Color.DarkKhaki
+        Me.chkAutoStopVidWndCover.CheckedColor = System.Drawing.Color.DarkGreen
+        Me.chkAutoStopVidWndCover.SetChecked(False)
         Me.chkAutoStopVidWndCover.Cursor = System.Windows.Forms.Cursors.Hand
         Me.chkAutoStopVidWndCover.Font = New System.Drawing.Font("Segoe UI Semibold", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(163, Byte))
         Me.chkAutoStopVidWndCover.Location = New System.Drawing.Point(13, 63)
         Me.chkAutoStopVidWndCover.Name = "chkAutoStopVidWndCover"
-        Me.chkAutoStopVidWndCover.g07XmAJSyR = CheckBoxControl.nUYp816yjW8KtWus2PT.Cg22VnP
+        Me.chkAutoStopVidWndCover.Style = CheckBoxControl.CheckBoxStyle.Flat
         Me.chkAutoStopVidWndCover.Size = New System.Drawing.Size(553, 22)
         Me.chkAutoStopVidWndCover.TabIndex = 40
         Me.chkAutoStopVidWndCover.Text = "Auto stop video when window cover part of screen"
@@ -641,21 +641,21 @@ Partial Public Class frmmain
         'FlatButton4
         '
         Me.FlatButton4.BackColor = System.Drawing.Color.FromArgb(CType(CType(53, Byte), Integer), CType(CType(58, Byte), Integer), CType(CType(60, Byte), Integer))
-        Me.FlatButton4.CA4C5hlJrx = System.Drawing.Color.FromArgb(CType(CType(53, Byte), Integer), CType(CType(58, Byte), Integer), CType(CType(60, Byte), Integer))
+        Me.FlatButton4.BaseColor = System.Drawing.Color.FromArgb(CType(CType(53, Byte), Integer), CType(CType(58, Byte), Integer), CType(CType(60, Byte), Integer))
         Me.FlatButton4.Cursor = System.Windows.Forms.Cursors.Hand
         Me.FlatButton4.Enabled = False
         Me.FlatButton4.Font = New System.Drawing.Font("Segoe UI", 24.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(163, Byte))
         Me.FlatButton4.Location = New System.Drawing.Point(3, 12)
         Me.FlatButton4.Name = "FlatButton4"
-        Me.FlatButton4.DaQCmS8iOT = False
+        Me.FlatButton4.Rounded = False
         Me.FlatButton4.Size = New System.Drawing.Size(183, 73)
         Me.FlatButton4.TabIndex = 77
-        Me.FlatButton4.kdiCXltBrF = System.Drawing.Color.White
+        Me.FlatButton4.TextColor = System.Drawing.Color.White
         '
         'GroupPlayList
         '
         Me.GroupPlayList.BackColor = System.Drawing.Color.CadetBlue
-        Me.GroupPlayList.okfAKE7sYX = System.Drawing.Color.FromArgb(CType(CType(200, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(220, Byte), Integer))
+        Me.GroupPlayList.BaseColor = System.Drawing.Color.FromArgb(CType(CType(200, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(220, Byte), Integer))
         Me.GroupPlayList.Controls.Add(Me.lblline)
         Me.GroupPlayList.Controls.Add(Me.lblresolution)
         Me.GroupPlayList.Controls.Add(Me.PTrackBar)
@@ -663,7 +663,7 @@ Partial Public Class frmmain
         Me.GroupPlayList.Font = New System.Drawing.Font("Segoe UI", 10.0!)
         Me.GroupPlayList.Location = New System.Drawing.Point(227, 27)
         Me.GroupPlayList.Name = "GroupPlayList"
-        Me.GroupPlayList.DETAxjEY40(False)
+        Me.GroupPlayList.SetShowText(False)
         Me.GroupPlayList.Size = New System.Drawing.Size(580, 456)
         Me.GroupPlayList.TabIndex = 0
         Me.GroupPlayList.Text = "GroupPlaylist"
@@ -764,14 +764,14 @@ Partial Public Class frmmain
         'GroupControlBox
         '
         Me.GroupControlBox.BackColor = System.Drawing.Color.CadetBlue
-        Me.GroupControlBox.okfAKE7sYX = System.Drawing.Color.FromArgb(CType(CType(200, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(220, Byte), Integer))
+        Me.GroupControlBox.BaseColor = System.Drawing.Color.FromArgb(CType(CType(200, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(220, Byte), Integer))
         Me.GroupControlBox.Controls.Add(Me.lblMaximum)
         Me.GroupControlBox.Controls.Add(Me.lblminimum)
         Me.GroupControlBox.Controls.Add(Me.lblclose)
         Me.GroupControlBox.Font = New System.Drawing.Font("Segoe UI", 10.0!)
         Me.GroupControlBox.Location = New System.Drawing.Point(694, 2)
         Me.GroupControlBox.Name = "GroupControlBox"
-        Me.GroupControlBox.DETAxjEY40(False)
+        Me.GroupControlBox.SetShowText(False)
         Me.GroupControlBox.Size = New System.Drawing.Size(59, 19)
         Me.GroupControlBox.TabIndex = 46
         Me.GroupControlBox.Text = "FlatGroupBox2"
@@ -821,87 +821,87 @@ Partial Public Class frmmain
         'btnabout
         '
         Me.btnabout.BackColor = System.Drawing.Color.Transparent
-        Me.btnabout.CA4C5hlJrx = System.Drawing.Color.LightCoral
+        Me.btnabout.BaseColor = System.Drawing.Color.LightCoral
         Me.btnabout.Cursor = System.Windows.Forms.Cursors.Hand
         Me.btnabout.Font = New System.Drawing.Font("Segoe UI", 12.0!)
         Me.btnabout.Location = New System.Drawing.Point(25, 220)
         Me.btnabout.Name = "btnabout"
-        Me.btnabout.DaQCmS8iOT = False
+        Me.btnabout.Rounded = False
         Me.btnabout.Size = New System.Drawing.Size(133, 23)
         Me.btnabout.TabIndex = 45
         Me.btnabout.Text = "About"
-        Me.btnabout.kdiCXltBrF = System.Drawing.Color.FromArgb(CType(CType(50, Byte), Integer), CType(CType(50, Byte), Integer), CType(CType(50, Byte), Integer))
+        Me.btnabout.TextColor = System.Drawing.Color.FromArgb(CType(CType(50, Byte), Integer), CType(CType(50, Byte), Integer), CType(CType(50, Byte), Integer))
         Me.btnabout.Visible = False
         '
         'FlatGroupBox1
         '
         Me.FlatGroupBox1.BackColor = System.Drawing.Color.Transparent
-        Me.FlatGroupBox1.okfAKE7sYX = System.Drawing.Color.FromArgb(CType(CType(53, Byte), Integer), CType(CType(58, Byte), Integer), CType(CType(60, Byte), Integer))
+        Me.FlatGroupBox1.BaseColor = System.Drawing.Color.FromArgb(CType(CType(53, Byte), Integer), CType(CType(58, Byte), Integer), CType(CType(60, Byte), Integer))
         Me.FlatGroupBox1.Font = New System.Drawing.Font("Segoe UI", 10.0!)
         Me.FlatGroupBox1.Location = New System.Drawing.Point(-5, 6)
         Me.FlatGroupBox1.Name = "FlatGroupBox1"
-        Me.FlatGroupBox1.DETAxjEY40(True)
+        Me.FlatGroupBox1.SetShowText(True)
         Me.FlatGroupBox1.Size = New System.Drawing.Size(38, 39)
         Me.FlatGroupBox1.TabIndex = 41
         '
         'btnPlaylist
         '
         Me.btnPlaylist.BackColor = System.Drawing.Color.Transparent
-        Me.btnPlaylist.CA4C5hlJrx = System.Drawing.Color.LightCoral
+        Me.btnPlaylist.BaseColor = System.Drawing.Color.LightCoral
         Me.btnPlaylist.Cursor = System.Windows.Forms.Cursors.Hand
         Me.btnPlaylist.Font = New System.Drawing.Font("Segoe UI", 12.0!)
         Me.btnPlaylist.Location = New System.Drawing.Point(25, 102)
         Me.btnPlaylist.Name = "btnPlaylist"
-        Me.btnPlaylist.DaQCmS8iOT = False
+        Me.btnPlaylist.Rounded = False
         Me.btnPlaylist.Size = New System.Drawing.Size(133, 24)
         Me.btnPlaylist.TabIndex = 40
         Me.btnPlaylist.Text = "Playlist"
-        Me.btnPlaylist.kdiCXltBrF = System.Drawing.Color.FromArgb(CType(CType(50, Byte), Integer), CType(CType(50, Byte), Integer), CType(CType(50, Byte), Integer))
+        Me.btnPlaylist.TextColor = System.Drawing.Color.FromArgb(CType(CType(50, Byte), Integer), CType(CType(50, Byte), Integer), CType(CType(50, Byte), Integer))
         Me.btnPlaylist.Visible = False
         '
         'btnRegister
         '
         Me.btnRegister.BackColor = System.Drawing.Color.Transparent
-        Me.btnRegister.CA4C5hlJrx = System.Drawing.Color.LightCoral
+        Me.btnRegister.BaseColor = System.Drawing.Color.LightCoral
         Me.btnRegister.Cursor = System.Windows.Forms.Cursors.Hand
         Me.btnRegister.Font = New System.Drawing.Font("Segoe UI", 12.0!)
         Me.btnRegister.Location = New System.Drawing.Point(25, 191)
         Me.btnRegister.Name = "btnRegister"
-        Me.btnRegister.DaQCmS8iOT = False
+        Me.btnRegister.Rounded = False
         Me.btnRegister.Size = New System.Drawing.Size(133, 23)
         Me.btnRegister.TabIndex = 36
         Me.btnRegister.Text = "Register"
-        Me.btnRegister.kdiCXltBrF = System.Drawing.Color.FromArgb(CType(CType(50, Byte), Integer), CType(CType(50, Byte), Integer), CType(CType(50, Byte), Integer))
+        Me.btnRegister.TextColor = System.Drawing.Color.FromArgb(CType(CType(50, Byte), Integer), CType(CType(50, Byte), Integer), CType(CType(50, Byte), Integer))
         Me.btnRegister.Visible = False
         '
         'btnAddNew
         '
         Me.btnAddNew.BackColor = System.Drawing.Color.Transparent
-        Me.btnAddNew.CA4C5hlJrx = System.Drawing.Color.LightCoral
+        Me.btnAddNew.BaseColor = System.Drawing.Color.LightCoral
         Me.btnAddNew.Cursor = System.Windows.Forms.Cursors.Hand
         Me.btnAddNew.Font = New System.Drawing.Font("Segoe UI", 12.0!)
         Me.btnAddNew.Location = New System.Drawing.Point(25, 132)
         Me.btnAddNew.Name = "btnAddNew"
-        Me.btnAddNew.DaQCmS8iOT = False
+        Me.btnAddNew.Rounded = False
         Me.btnAddNew.Size = New System.Drawing.Size(133, 24)
         Me.btnAddNew.TabIndex = 35
         Me.btnAddNew.Text = "Add new"
-        Me.btnAddNew.kdiCXltBrF = System.Drawing.Color.FromArgb(CType(CType(50, Byte), Integer), CType(CType(50, Byte), Integer), CType(CType(50, Byte), Integer))
+        Me.btnAddNew.TextColor = System.Drawing.Color.FromArgb(CType(CType(50, Byte), Integer), CType(CType(50, Byte), Integer), CType(CType(50, Byte), Integer))
         Me.btnAddNew.Visible = False
         '
         'btnSetting
         '
         Me.btnSetting.BackColor = System.Drawing.Color.Transparent
-        Me.btnSetting.CA4C5hlJrx = System.Drawing.Color.LightCoral
+        Me.btnSetting.BaseColor = System.Drawing.Color.LightCoral
         Me.btnSetting.Cursor = System.Windows.Forms.Cursors.Hand
         Me.btnSetting.Font = New System.Drawing.Font("Segoe UI", 12.0!)
         Me.btnSetting.Location = New System.Drawing.Point(25, 162)
         Me.btnSetting.Name = "btnSetting"
-        Me.btnSetting.DaQCmS8iOT = False
+        Me.btnSetting.Rounded = False
         Me.btnSetting.Size = New System.Drawing.Size(133, 23)
         Me.btnSetting.TabIndex = 34
         Me.btnSetting.Text = "Setting"
-        Me.btnSetting.kdiCXltBrF = System.Drawing.Color.FromArgb(CType(CType(50, Byte), Integer), CType(CType(50, Byte), Integer), CType(CType(50, Byte), Integer))
+        Me.btnSetting.TextColor = System.Drawing.Color.FromArgb(CType(CType(50, Byte), Integer), CType(CType(50, Byte), Integer), CType(CType(50, Byte), Integer))
         Me.btnSetting.Visible = False
         '
         'frmmain
