@@ -15,11 +15,11 @@ Public Class AppStateTests
         Dim file As String = IO.Path.Combine(AppGlobals.AppState.DefaultDataPath, "VDesktop", "tblData.dat")
         If IO.File.Exists(file) Then IO.File.Delete(file)
         Using f As New VDesktop.frmmain
-            AppGlobals.AppState.CurrentShareData = New Hashtable From {{"clip", 42}}
+            AppGlobals.AppState.VideoPositions = New Hashtable From {{"clip", 42}}
             CallHidden(f, "HandleShutdown", f, EventArgs.Empty)
-            AppGlobals.AppState.CurrentShareData = New Hashtable
-            f.Loadhashobj("tblData.dat", AppGlobals.AppState.CurrentShareData)
-            Assert.Equal(42, AppGlobals.AppState.CurrentShareData("clip"))
+            AppGlobals.AppState.VideoPositions = New Hashtable
+            f.Loadhashobj("tblData.dat", AppGlobals.AppState.VideoPositions)
+            Assert.Equal(42, AppGlobals.AppState.VideoPositions("clip"))
         End Using
     End Sub
 

@@ -35,11 +35,11 @@ Public Class PlayerTests
     Public Sub New(fixture As PlayerFixture)
         Main = fixture.Main
         ClosePlayers()
-        AppState.VideoUrlTonext = Nothing
+        AppState.NextVideoUrl = Nothing
         AppState.AutoPlayVideo = False
-        AppState.VPPause = True
-        AppState.VAutoPause = True
-        AppState.myhastableVideosinSeccion.Clear()
+        AppState.PlayRequested = True
+        AppState.PlayAllowed = True
+        AppState.VideoPositions.Clear()
     End Sub
 
     Shared Sub ClosePlayers()

@@ -15,7 +15,7 @@ Namespace AppGlobals
         Public DefaultDataPath As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
         Public OSName As String = ""
         Public PathVideo As String
-        Public VideoUrlTonext As String
+        Public NextVideoUrl As String
         Public ValueTransparentIcon As Integer = 255
         Public SlideshowSeconds As Integer
         Public IsRegisteredVersion As Boolean
@@ -25,19 +25,19 @@ Namespace AppGlobals
         Public AutoStopVideo As Boolean
         Public ShowTrackbar As Boolean
         Public IsMuted As Boolean
-        Public VPPause As Boolean
-        Public VAutoPause As Boolean
-        Public b_Formstart As Boolean
-        Public bublic_bvisibleform As Boolean
-        ' The table read from and written to tblData.dat.
-        Public CurrentShareData As New Hashtable
+        Public PlayRequested As Boolean
+        Public PlayAllowed As Boolean
+        Public IsClosing As Boolean
+        Public TrackbarShown As Boolean
+        ' The last position of each video path, read from and written to tblData.dat.
+        Public VideoPositions As New Hashtable
         Public CustomFonts As New VDesktop.CustomFont
         Public iconfont As New VDesktop.CustomFont
         Public HeaderStyle As New VDesktop.CustomFont
         Public lNewMEDIA As OpacityEffects.EncoderHost
         Public FormImgBackground As VDesktop.FormImgBackground
         Public NextFolderImage As Image = New Bitmap(1, 1)
-        Public cambiaImag As Image = New Bitmap(1, 1)
+        Public ChangeImage As Image = New Bitmap(1, 1)
         Public HomeImage As Image = New Bitmap(1, 1)
         Public iconObject As VDesktop.DesktopIcons
 
@@ -68,60 +68,6 @@ Namespace AppGlobals
             End Set
         End Property
 
-        Public Property myApplicationdataFolder As String
-            Get
-                Return DefaultDataPath
-            End Get
-            Set(value As String)
-                DefaultDataPath = value
-            End Set
-        End Property
-
-        Public Property TransparentValue As Integer
-            Get
-                Return ValueTransparentIcon
-            End Get
-            Set(value As Integer)
-                ValueTransparentIcon = value
-            End Set
-        End Property
-
-        Public Property autostopvidwhencover As Boolean
-            Get
-                Return AutoPauseVideo
-            End Get
-            Set(value As Boolean)
-                AutoPauseVideo = value
-            End Set
-        End Property
-
-        Public Property ahideicon As Boolean
-            Get
-                Return AutoHideIcon
-            End Get
-            Set(value As Boolean)
-                AutoHideIcon = value
-            End Set
-        End Property
-
-        Public Property autoplay As Boolean
-            Get
-                Return AutoPlayVideo
-            End Get
-            Set(value As Boolean)
-                AutoPlayVideo = value
-            End Set
-        End Property
-
-        Public Property myhastableVideosinSeccion As Hashtable
-            Get
-                Return CurrentShareData
-            End Get
-            Set(value As Hashtable)
-                CurrentShareData = value
-            End Set
-        End Property
-
         ''' <summary>
         ''' The idle limit is the SecondIdleSystem setting itself; it is written to disk when the
         ''' settings are saved.
@@ -139,11 +85,7 @@ Namespace AppGlobals
             Return CType(MessageBox.Show(owner, text, Application.ProductName, MessageBoxButtons.YesNo, MessageBoxIcon.Question), MsgBoxResult)
         End Function
 
-        Public Function dF5RUAhDw4(text As String, owner As Form) As DialogResult
-            Return CType(ShowQuestionDialog(text, owner), DialogResult)
-        End Function
-
-        Public Sub ShowDialogUserCode(text As String, owner As Form)
+        Public Sub ShowMessage(text As String, owner As Form)
             MessageBox.Show(owner, text, Application.ProductName)
         End Sub
 
@@ -153,10 +95,6 @@ Namespace AppGlobals
 
         Public Sub ShowWarningMessage(text As String, owner As Form)
             MessageBox.Show(owner, text, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
-        End Sub
-
-        Public Sub ShowWarning(text As String, owner As Form)
-            ShowWarningMessage(text, owner)
         End Sub
 
         Public Sub ShowErrorMessage(text As String, owner As Form)

@@ -7,9 +7,9 @@ Namespace VDesktop
 ''' <summary>
 ''' The player window: a borderless form over the primary screen, behind the other windows (on the
 ''' desktop layer when it can be found), hosting the player control "mplayer".
-''' AppState.VPPause is True while the user's play/pause choice is play, and AppState.VAutoPause is
-''' True while the desktop watch lets the video play. AppState.myhastableVideosinSeccion keeps the
-''' last position of each video path, so a video played again goes on where it was left.
+''' AppState.PlayRequested is True while the user's play/pause choice is play, and
+''' AppState.PlayAllowed is True while the desktop watch lets the video play. AppState.VideoPositions
+''' keeps the last position of each video path, so a video played again goes on where it was left.
 ''' </summary>
 Public Class MediaDesktop
     Inherits System.Windows.Forms.Form
@@ -48,11 +48,11 @@ Public Class MediaDesktop
 
         mplayer.settings.enableErrorDialogs = False
         SoundEnable()
-        ' VideoUrlTonext is the choice made before the player existed; it is used once.
+        ' NextVideoUrl is the choice made before the player existed; it is used once.
         Dim url As String = My.Settings.URLVIDEO
-        If Not String.IsNullOrEmpty(AppState.VideoUrlTonext) Then
-            url = AppState.VideoUrlTonext
-            AppState.VideoUrlTonext = Nothing
+        If Not String.IsNullOrEmpty(AppState.NextVideoUrl) Then
+            url = AppState.NextVideoUrl
+            AppState.NextVideoUrl = Nothing
         End If
         ChangeVideo2(url)
         tmrMedia.Start()
@@ -65,10 +65,10 @@ Public Class MediaDesktop
         AppState.PathVideo = path
         _playTime.Reset()
         mplayer.URL = path
-        If AppState.myhastableVideosinSeccion.ContainsKey(path) AndAlso mplayer.Ctlcontrols.isAvailable("currentPosition") Then
-            mplayer.Ctlcontrols.currentPosition = CDbl(AppState.myhastableVideosinSeccion(path))
+        If AppState.VideoPositions.ContainsKey(path) AndAlso mplayer.Ctlcontrols.isAvailable("currentPosition") Then
+            mplayer.Ctlcontrols.currentPosition = CDbl(AppState.VideoPositions(path))
         End If
-        AppState.VPPause = True
+        AppState.PlayRequested = True
         ShowPlayPause()
     End Sub
 
@@ -76,12 +76,12 @@ Public Class MediaDesktop
     ''' True pauses before a seek (the seek's mouse-up then toggles it back to play); False toggles.
     ''' </summary>
     Public Sub PlayPausetoggleVideo(forSeek As Boolean)
-        If forSeek OrElse AppState.VPPause Then
+        If forSeek OrElse AppState.PlayRequested Then
             mplayer.Ctlcontrols.pause()
-            AppState.VPPause = False
+            AppState.PlayRequested = False
         Else
             mplayer.Ctlcontrols.play()
-            AppState.VPPause = True
+            AppState.PlayRequested = True
         End If
         ShowPlayPause()
     End Sub
@@ -105,12 +105,12 @@ Public Class MediaDesktop
     Private Sub ShowPlayPause()
         Dim main As frmmain = MainForm()
         ' Image 0 is the pause button, shown while playing; image 1 is the play button.
-        If main IsNot Nothing Then main.picPlayPause.BackgroundImage = main.ImageList1.Images(If(AppState.VPPause, 0, 1))
+        If main IsNot Nothing Then main.picPlayPause.BackgroundImage = main.ImageList1.Images(If(AppState.PlayRequested, 0, 1))
     End Sub
 
     Private Sub KeepPosition()
         If Not String.IsNullOrEmpty(AppState.PathVideo) AndAlso mplayer.Ctlcontrols.isAvailable("currentPosition") Then
-            AppState.myhastableVideosinSeccion(AppState.PathVideo) = mplayer.Ctlcontrols.currentPosition
+            AppState.VideoPositions(AppState.PathVideo) = mplayer.Ctlcontrols.currentPosition
         End If
     End Sub
 
@@ -131,7 +131,7 @@ Public Class MediaDesktop
         Dim main As frmmain = MainForm()
         ' The watch runs only while the main window is hidden.
         If main IsNot Nothing AndAlso main.Visible AndAlso BackgroundWorker1.IsBusy Then BackgroundWorker1.CancelAsync()
-        If AppState.bublic_bvisibleform AndAlso main IsNot Nothing Then ShowMediaInfo(main)
+        If AppState.TrackbarShown AndAlso main IsNot Nothing Then ShowMediaInfo(main)
         If AppState.AutoPlayVideo AndAlso _playTime.Elapsed.TotalSeconds >= AppState.SlideshowSeconds Then PlayNext(main)
     End Sub
 
@@ -193,11 +193,11 @@ Public Class MediaDesktop
     ''' </summary>
     Private Sub HoldVideo(hold As Boolean)
         If hold Then
-            AppState.VAutoPause = False
+            AppState.PlayAllowed = False
             mplayer.Ctlcontrols.pause()
-        ElseIf Not AppState.VAutoPause Then
-            AppState.VAutoPause = True
-            If AppState.VPPause Then mplayer.Ctlcontrols.play()
+        ElseIf Not AppState.PlayAllowed Then
+            AppState.PlayAllowed = True
+            If AppState.PlayRequested Then mplayer.Ctlcontrols.play()
         End If
     End Sub
 

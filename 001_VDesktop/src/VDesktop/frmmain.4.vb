@@ -220,7 +220,7 @@ Partial Public Class frmmain
         ListBox1.AllowDrop = True
         AddHandler SystemEvents.PowerModeChanged, AddressOf OnPowerModeChanged
 
-        Loadhashobj("tblData.dat", AppState.CurrentShareData)
+        Loadhashobj("tblData.dat", AppState.VideoPositions)
 
         If AppState.OSName = "" Then
             ' Any system whose name lacks "windows 7" is grouped as "WIN 8, 10". This check runs
@@ -275,8 +275,8 @@ Partial Public Class frmmain
         Process.GetCurrentProcess.PriorityClass = ProcessPriorityClass.Normal
 
         cpu = New clsMemory
-        AppState.VPPause = True
-        AppState.VAutoPause = True
+        AppState.PlayRequested = True
+        AppState.PlayAllowed = True
 
         CType(GetWindowState(Me), System.Windows.Forms.Timer).Enabled = True
 
@@ -308,7 +308,7 @@ Partial Public Class frmmain
 
             oldwallpaper = Application.StartupPath & "\filenotfound.wmv"
 
-            AppState.VAutoPause = True
+            AppState.PlayAllowed = True
 
             ' When the playing item is the one being deleted, the player is switched to
             ' filenotfound.wmv before the file is deleted.
@@ -320,7 +320,7 @@ Partial Public Class frmmain
         Try
             System.IO.File.Delete(Application.StartupPath & "\" & video.Name & "." & video.typefile)
         Catch ex As Exception
-            AppState.ShowDialogUserCode(ex.ToString, Me)
+            AppState.ShowMessage(ex.ToString, Me)
 
             Exit Sub
         End Try
@@ -345,13 +345,13 @@ Partial Public Class frmmain
 
         Select Case e.Mode
 
-            ' After waking from sleep, the pause flags are set before the current video is
+            ' After waking from sleep, the play flags are set before the current video is
             ' reloaded. Suspend and status changes are ignored.
             Case PowerModes.Resume
 
-                AppState.VPPause = True
+                AppState.PlayRequested = True
 
-                AppState.VAutoPause = True
+                AppState.PlayAllowed = True
 
                 VideoPlayer.ChangeVideo2(AppState.PathVideo)
 

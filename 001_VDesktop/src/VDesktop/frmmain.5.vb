@@ -48,7 +48,7 @@ Partial Public Class frmmain
         End If
     End Sub
     Private Sub HandleShutdown(sender As System.Object, e As System.EventArgs)
-        AppGlobals.AppState.b_Formstart = True
+        AppGlobals.AppState.IsClosing = True
 
         Try
             ' CleanupThread stays Nothing until the list has been refreshed once; the empty Catch
@@ -84,12 +84,12 @@ Partial Public Class frmmain
         My.Settings.Save()
         Try
             ' A failed save is ignored so that shutdown can continue.
-            SaveHashtable("tblData.dat", AppGlobals.AppState.CurrentShareData)
+            SaveHashtable("tblData.dat", AppGlobals.AppState.VideoPositions)
         Catch ex As Exception
         End Try
 
         AppGlobals.AppState.NextFolderImage.Dispose()
-        AppGlobals.AppState.cambiaImag.Dispose()
+        AppGlobals.AppState.ChangeImage.Dispose()
         AppGlobals.AppState.HomeImage.Dispose()
         myMemory = Nothing
     End Sub
@@ -139,7 +139,7 @@ Partial Public Class frmmain
             My.Settings.URLVIDEO = strevo
             My.Settings.Save()
 
-            AppGlobals.AppState.VideoUrlTonext = strevo
+            AppGlobals.AppState.NextVideoUrl = strevo
             GetTimer1().Enabled = True
 
             GetTimer1().Start()
@@ -205,12 +205,12 @@ Partial Public Class frmmain
     End Function
     Private Sub HandleVisibleChanged(sender As Object, e As EventArgs)
         If Me.Visible Then
-            AppGlobals.AppState.bublic_bvisibleform = chkShowTrackbar.IsChecked()
+            AppGlobals.AppState.TrackbarShown = chkShowTrackbar.IsChecked()
             If _isHighPriority Then
                 GetDetectMouseTimer().Start()
             End If
         Else
-            AppGlobals.AppState.bublic_bvisibleform = False
+            AppGlobals.AppState.TrackbarShown = False
             GetDetectMouseTimer().Stop()
         End If
     End Sub

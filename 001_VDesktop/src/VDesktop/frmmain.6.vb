@@ -82,7 +82,7 @@ Partial Public Class frmmain
         ' Tag holds the index of the language in use. If the selection still matches it, nothing
         ' happens.
         If cbolanguage.SelectedIndex <> Val(cbolanguage.Tag) Then
-            If AppGlobals.AppState.dF5RUAhDw4(CStr(AppGlobals.AppState.Translations("restartprogram")), Me) = DialogResult.Yes Then
+            If AppGlobals.AppState.ShowQuestionDialog(CStr(AppGlobals.AppState.Translations("restartprogram")), Me) = MsgBoxResult.Yes Then
                 ' Index 0 maps to "en" and any other index maps to "vi".
                 If cbolanguage.SelectedIndex = 0 Then
                     My.Settings.language = "en"
