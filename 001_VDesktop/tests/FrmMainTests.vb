@@ -165,7 +165,7 @@ Public Class FrmMainTests
 
     <Fact>
     Public Sub WindowFadesWhenTheMouseLeavesAndComesBack()
-        Dim fade = CType(GetType(frmmain).GetField("HotKeyRegistrar", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Main), OpacityEffects.EncoderHost)
+        Dim fade = CType(GetType(frmmain).GetField("_windowOpacity", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Main), OpacityEffects.WindowOpacity)
         For Each inside In {False, True}
             Cursor.Position = If(inside, Main.PointToScreen(New Point(20, 20)), New Point(Main.Left - 5, Main.Top - 5))
             CallHidden(Main, "OnMouseHoverTick", Main.tmrdetectposmouse, EventArgs.Empty)

@@ -34,7 +34,7 @@ Namespace AppGlobals
         Public CustomFonts As New VDesktop.CustomFont
         Public iconfont As New VDesktop.CustomFont
         Public HeaderStyle As New VDesktop.CustomFont
-        Public lNewMEDIA As OpacityEffects.EncoderHost
+        Public LayeredWindow As OpacityEffects.WindowOpacity
         Public FormImgBackground As VDesktop.FormImgBackground
         Public NextFolderImage As Image = New Bitmap(1, 1)
         Public ChangeImage As Image = New Bitmap(1, 1)

@@ -15,10 +15,10 @@ Public Class DesktopIcons
         Return NativeMethods.FindWindowEx(defView, IntPtr.Zero, "SysListView32", Nothing)
     End Function
 
-    ''' <summary>Alpha 0-255 of the icon list, 255 = opaque; clickThrough as in EncoderHost.SetOpacity.</summary>
+    ''' <summary>Alpha 0-255 of the icon list, 255 = opaque; clickThrough as in WindowOpacity.SetOpacity.</summary>
     Public Sub SetTransparentIcon(alpha As Integer, clickThrough As Boolean)
         Dim list As IntPtr = FindIconList()
-        If list <> IntPtr.Zero Then Call New EncoderHost(list).SetOpacity(CByte(alpha), clickThrough)
+        If list <> IntPtr.Zero Then Call New WindowOpacity(list).SetOpacity(CByte(alpha), clickThrough)
     End Sub
 End Class
 End Namespace

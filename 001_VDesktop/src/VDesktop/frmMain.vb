@@ -64,7 +64,7 @@ Partial Public Class frmmain
     Dim _defaultThumbnail As Image = New Bitmap(128, 128)
     Dim CleanupThread As Threading.Thread
     Dim _isHighPriority As Boolean
-    Dim HotKeyRegistrar As OpacityEffects.EncoderHost
+    Dim _windowOpacity As OpacityEffects.WindowOpacity
     Dim StartedAutomatically As Boolean
     Dim BackgroundThread As Threading.Thread
     Dim _lastMouseMove As DateTime

@@ -190,8 +190,8 @@ Partial Public Class frmmain
         txtBitratevideo.Text = CInt(My.Settings.bitratevideo)
         chkShowcursor.Checked = My.Settings.showcursor
 
-        HotKeyRegistrar = New EncoderHost(Me.Handle)
-        HotKeyRegistrar.Register()
+        _windowOpacity = New WindowOpacity(Me.Handle)
+        _windowOpacity.MakeLayered()
 
         If IsServiceInstalled() Then
             chkRun.Checked = True

@@ -58,9 +58,9 @@ Partial Public Class frmmain
         End Try
 
         Try
-            If AppGlobals.AppState.lNewMEDIA IsNot Nothing Then
-                FlushProtocolState(AppGlobals.AppState.lNewMEDIA)
-                AppGlobals.AppState.lNewMEDIA = Nothing
+            If AppGlobals.AppState.LayeredWindow IsNot Nothing Then
+                DropLayered(AppGlobals.AppState.LayeredWindow)
+                AppGlobals.AppState.LayeredWindow = Nothing
             End If
         Catch
         End Try

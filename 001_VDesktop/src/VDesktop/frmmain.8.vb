@@ -204,8 +204,8 @@ Partial Public Class frmmain
 
                         ' EndUpdate runs only at opacity 100, which is set only right after
                         ' BeginUpdate below, so each BeginUpdate is matched once.
-                        If HotKeyRegistrar.GetOpacity() = 100 Then
-                            HotKeyRegistrar.SetOpacity(255, False)
+                        If _windowOpacity.GetOpacity() = 100 Then
+                            _windowOpacity.SetOpacity(255, False)
                             ListBox1.EndUpdate()
                         End If
                         Exit Sub
@@ -214,9 +214,9 @@ Partial Public Class frmmain
             End If
         End If
 
-        If Me.Visible And HotKeyRegistrar.GetOpacity() = 255 Then
+        If Me.Visible And _windowOpacity.GetOpacity() = 255 Then
             ListBox1.BeginUpdate()
-            HotKeyRegistrar.SetOpacity(100, False)
+            _windowOpacity.SetOpacity(100, False)
         End If
     End Sub
 

@@ -214,8 +214,8 @@ Partial Public Class frmmain
         Return DirectCast(target, My.MySettings).IndexItemSelected
     End Function
 
-    Friend Shared Sub FlushProtocolState(target As Object)
-        DirectCast(target, EncoderHost).FlushState()
+    Friend Shared Sub DropLayered(target As Object)
+        DirectCast(target, WindowOpacity).DropLayered()
     End Sub
 
     Friend Shared Sub SetSecondIdleSystem(target As Object, Value As Integer)
@@ -402,12 +402,12 @@ Partial Public Class frmmain
         Return Control.MousePosition
     End Function
 
-    Friend Shared Function GetProtocolFlag(target As Object) As Byte
-        Return DirectCast(target, EncoderHost).GetFlag()
+    Friend Shared Function GetWindowOpacity(target As Object) As Byte
+        Return DirectCast(target, WindowOpacity).GetOpacity()
     End Function
 
-    Friend Shared Sub SetProtocolFlag(target As Object, value As Byte, enabled As Boolean)
-        DirectCast(target, EncoderHost).SetFlag(value, enabled)
+    Friend Shared Sub SetWindowOpacity(target As Object, value As Byte, clickThrough As Boolean)
+        DirectCast(target, WindowOpacity).SetOpacity(value, clickThrough)
     End Sub
 
     Friend Shared Sub SetTag(target As Object, value As Object)

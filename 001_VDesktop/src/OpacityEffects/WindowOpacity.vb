@@ -2,10 +2,9 @@ Imports NativeInterop
 
 Namespace OpacityEffects
 ''' <summary>
-''' The opacity of one window, as a layered window's alpha (0-255). GetFlag/SetFlag are the same
-''' opacity under the other names the form uses.
+''' The opacity of one window, as a layered window's alpha (0-255).
 ''' </summary>
-Public Class EncoderHost
+Public Class WindowOpacity
     Private ReadOnly _handle As IntPtr
 
     Public Sub New(handle As IntPtr)
@@ -13,7 +12,7 @@ Public Class EncoderHost
     End Sub
 
     ''' <summary>Makes the window layered and fully opaque.</summary>
-    Public Sub Register()
+    Public Sub MakeLayered()
         SetOpacity(255, False)
     End Sub
 
@@ -31,16 +30,8 @@ Public Class EncoderHost
         NativeMethods.SetLayeredWindowAttributes(_handle, 0, value, NativeMethods.LWA_ALPHA)
     End Sub
 
-    Public Function GetFlag() As Byte
-        Return GetOpacity()
-    End Function
-
-    Public Sub SetFlag(value As Byte, clickThrough As Boolean)
-        SetOpacity(value, clickThrough)
-    End Sub
-
     ''' <summary>Drops the layered style: the window is drawn opaque again.</summary>
-    Public Sub FlushState()
+    Public Sub DropLayered()
         Dim style As Integer = NativeMethods.GetWindowLong(_handle, NativeMethods.GWL_EXSTYLE)
         NativeMethods.SetWindowLong(_handle, NativeMethods.GWL_EXSTYLE, style And Not (NativeMethods.WS_EX_LAYERED Or NativeMethods.WS_EX_TRANSPARENT))
     End Sub
