@@ -11,14 +11,14 @@ Public Class AppStateTests
     End Sub
 
     <Fact>
-    Public Sub TableSavedAtShutdownIsReadBackByLoadhashobj()
+    Public Sub TableSavedAtShutdownIsReadBackByLoadHashtable()
         Dim file As String = IO.Path.Combine(AppGlobals.AppState.DefaultDataPath, "VDesktop", "tblData.dat")
         If IO.File.Exists(file) Then IO.File.Delete(file)
         Using f As New VDesktop.frmmain
             AppGlobals.AppState.VideoPositions = New Hashtable From {{"clip", 42}}
             CallHidden(f, "HandleShutdown", f, EventArgs.Empty)
             AppGlobals.AppState.VideoPositions = New Hashtable
-            f.Loadhashobj("tblData.dat", AppGlobals.AppState.VideoPositions)
+            f.LoadHashtable("tblData.dat", AppGlobals.AppState.VideoPositions)
             Assert.Equal(42, AppGlobals.AppState.VideoPositions("clip"))
         End Using
     End Sub
@@ -30,7 +30,7 @@ Public Class AppStateTests
         IO.File.WriteAllText(IO.Path.Combine(folder, "tblData.dat"), "not a table")
         Dim table As New Hashtable From {{"clip", 1}}
         Using f As New VDesktop.frmmain
-            f.Loadhashobj("tblData.dat", table)
+            f.LoadHashtable("tblData.dat", table)
         End Using
         Assert.Empty(table)
         Assert.False(IO.File.Exists(IO.Path.Combine(folder, "tblData.dat")))

@@ -34,7 +34,7 @@ Public Module TestApp
     ''' Waits, pumping messages, for the thumbnail thread that RefreshVideoList starts.
     ''' </summary>
     Public Sub WaitThumbnails(main As VDesktop.frmmain)
-        Dim thumbs = GetType(VDesktop.frmmain).GetField("CleanupThread", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim thumbs = GetType(VDesktop.frmmain).GetField("ThumbnailThread", BindingFlags.NonPublic Or BindingFlags.Instance)
         Pump(Function() thumbs.GetValue(main) Is Nothing OrElse Not CType(thumbs.GetValue(main), Threading.Thread).IsAlive, 5)
     End Sub
 End Module

@@ -5,7 +5,7 @@ Public Class ThemeControlsTests
         Using f As New VDesktop.frmmain()
             Dim chk As VDesktop.CheckBoxControl = f.chkautoplay
             Dim calls As New List(Of Object)
-            VDesktop.frmmain.SetPlaybackMode(chk, New VDesktop.CheckBoxControl.CheckedChangedHandler(Sub(s) calls.Add(s)))
+            VDesktop.frmmain.SetCheckedChangedHandler(chk, New VDesktop.CheckBoxControl.CheckedChangedHandler(Sub(s) calls.Add(s)))
             CallHidden(chk, "OnClick", EventArgs.Empty)
             Assert.True(chk.Checked)
             Assert.Equal(New Object() {chk}, calls.ToArray())

@@ -54,13 +54,13 @@ Public Class MediaDesktop
             url = AppState.NextVideoUrl
             AppState.NextVideoUrl = Nothing
         End If
-        ChangeVideo2(url)
+        ChangeVideo(url)
         tmrMedia.Start()
         ' An automatic start leaves the main window hidden, so no hide click starts the watch.
         If CStr(Me.Tag) = "autostart" AndAlso Not BackgroundWorker1.IsBusy Then BackgroundWorker1.RunWorkerAsync()
     End Sub
 
-    Public Sub ChangeVideo2(path As String)
+    Public Sub ChangeVideo(path As String)
         KeepPosition()
         AppState.PathVideo = path
         _playTime.Reset()
@@ -93,10 +93,6 @@ Public Class MediaDesktop
     Public Sub SoundEnable()
         mplayer.settings.mute = AppState.IsMuted
     End Sub
-
-    Public Function GetBackgroundWorker1() As BackgroundWorker
-        Return BackgroundWorker1
-    End Function
 
     Private Function MainForm() As frmmain
         Return Application.OpenForms.OfType(Of frmmain)().FirstOrDefault()
@@ -160,7 +156,7 @@ Public Class MediaDesktop
         My.Settings.IndexItemSelected = index
         My.Settings.URLVIDEO = path
         My.Settings.Save()
-        ChangeVideo2(path)
+        ChangeVideo(path)
     End Sub
 
     Private Sub BackgroundWorker1_DoWork(sender As Object, e As DoWorkEventArgs) Handles BackgroundWorker1.DoWork

@@ -56,14 +56,14 @@ Partial Public Class frmmain
     ''' override above never closes it.
     ''' </summary>
     Dim _autoRunKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Microsoft\Windows\CurrentVersion\Run")
-    Dim _isLoaded As Boolean
-    Dim _isDraggingIcon As Boolean
-    Dim _isHoveringIcon As Boolean
+    Dim _pausePending As Boolean
+    Dim _valueMoved As Boolean
+    Dim _isPressed As Boolean
     Dim ShowTrayHint As Boolean
     Dim objMem As clsMemory
     Dim _defaultThumbnail As Image = New Bitmap(128, 128)
-    Dim CleanupThread As Threading.Thread
-    Dim _isHighPriority As Boolean
+    Dim ThumbnailThread As Threading.Thread
+    Dim _isDocked As Boolean
     Dim _windowOpacity As OpacityEffects.WindowOpacity
     Dim StartedAutomatically As Boolean
     Dim BackgroundThread As Threading.Thread
@@ -71,7 +71,7 @@ Partial Public Class frmmain
     Dim _pathAutoRun As String
     Dim _windowHandle As IntPtr
     Dim _fontsInitialized As Boolean
-    Dim _isMuted As Boolean
+    Dim _settingFontsInitialized As Boolean
     ''' <summary>
     ''' A Short holds at most 32767. Incrementing past that throws OverflowException under Visual
     ''' Basic's default checked arithmetic.

@@ -34,7 +34,7 @@ Partial Public Class frmmain
 
     End Class
 
-    Private Delegate Sub ImageListCallback(iindex As Short, image1 As Image, lst As ListBox)
+    Private Delegate Sub SetItemImageCallback(iindex As Short, image1 As Image, lst As ListBox)
 
 End Class
 

@@ -5,15 +5,15 @@ Partial Public Class frmmain
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' The compact layout that SaveWindowLayout records once and RestoreWindowLayout reads back.
+    ''' The compact layout that SaveWindowLayout records once and ToggleWindowLayout reads back.
     ''' </summary>
-    Dim RegistryStartup As New Hashtable
+    Dim CompactLayout As New Hashtable
 
     Public Sub New()
         AddHandler AppDomain.CurrentDomain.AssemblyResolve, AddressOf EmbeddedAssemblyLoader.Instance.OnAssemblyResolve
         InitializeComponent()
         AddHandler Load, AddressOf InitializeMainForm
-        AddHandler Shown, AddressOf OnFormLoad
+        AddHandler Shown, AddressOf OnFormShown
         AddHandler FormClosed, AddressOf HandleShutdown
         AddHandler VisibleChanged, AddressOf HandleVisibleChanged
         AddHandler Timer1.Tick, AddressOf Timer1_Tick
@@ -30,13 +30,13 @@ Partial Public Class frmmain
         AddHandler ListBox1.MeasureItem, AddressOf OnMeasureVideoItem
         AddHandler ListBox1.DrawItem, AddressOf OnDrawVideoItem
         AddHandler ListBox1.KeyDown, Sub(sender As Object, e As KeyEventArgs) If e.KeyCode = Keys.Delete Then DeleteSelectedVideo(sender, e)
-        SetPlaybackMode(chkAutoStopVidWndCover, New CheckBoxControl.CheckedChangedHandler(AddressOf SaveAutoStopWndCoverSetting))
-        SetPlaybackMode(chkautoplay, New CheckBoxControl.CheckedChangedHandler(AddressOf SaveAutoPlaySetting))
-        SetPlaybackMode(chkautohide, New CheckBoxControl.CheckedChangedHandler(AddressOf SaveAutoHideSetting))
-        SetPlaybackMode(chkAutoStopVideo, New CheckBoxControl.CheckedChangedHandler(AddressOf SaveAutoStopVideoSetting))
-        SetPlaybackMode(chkRun, New CheckBoxControl.CheckedChangedHandler(AddressOf ApplyAutoRunSetting))
-        SetPlaybackMode(chkShowTrackbar, New CheckBoxControl.CheckedChangedHandler(AddressOf ApplyTrackbarSetting))
-        SetPlaybackMode(chkTransparentIcon, New CheckBoxControl.CheckedChangedHandler(AddressOf SaveTransparentIconSetting))
+        SetCheckedChangedHandler(chkAutoStopVidWndCover, New CheckBoxControl.CheckedChangedHandler(AddressOf SaveAutoStopWndCoverSetting))
+        SetCheckedChangedHandler(chkautoplay, New CheckBoxControl.CheckedChangedHandler(AddressOf SaveAutoPlaySetting))
+        SetCheckedChangedHandler(chkautohide, New CheckBoxControl.CheckedChangedHandler(AddressOf SaveAutoHideSetting))
+        SetCheckedChangedHandler(chkAutoStopVideo, New CheckBoxControl.CheckedChangedHandler(AddressOf SaveAutoStopVideoSetting))
+        SetCheckedChangedHandler(chkRun, New CheckBoxControl.CheckedChangedHandler(AddressOf ApplyAutoRunSetting))
+        SetCheckedChangedHandler(chkShowTrackbar, New CheckBoxControl.CheckedChangedHandler(AddressOf ApplyTrackbarSetting))
+        SetCheckedChangedHandler(chkTransparentIcon, New CheckBoxControl.CheckedChangedHandler(AddressOf SaveTransparentIconSetting))
         AddHandler FlatTrackBar1.ValueChanged, AddressOf ApplyIconOpacity
         For Each infoButton As FlatButton In {btntooltipHighPriority, FlatButton1}
             AddMouseEnterHandler(infoButton, New EventHandler(AddressOf ShowTooltip))

@@ -2,18 +2,18 @@ Namespace VDesktop
 Partial Class frmmain
     Inherits System.Windows.Forms.Form
 
-#Region "Set Picture Safe"
+#Region "Set Item Image Safe"
     ''' <summary>
     ''' Can be called from any thread. Layout is suspended when id 0 arrives and resumed only when
     ''' the last index arrives, so images should come in index order. Any exception, such as an id
     ''' outside the list, is ignored.
     ''' </summary>
-    Private Sub PictureBoxSetImageSafe(ByVal id As Int16, img As Image, ls As ListBox)
+    Private Sub SetItemImageSafe(ByVal id As Int16, img As Image, ls As ListBox)
         Try
             If ls.InvokeRequired Then
                 ' Invoke is synchronous: the worker waits until the UI thread has run this same
                 ' method with the same arguments.
-                ls.Invoke(New ImageListCallback(AddressOf PictureBoxSetImageSafe), New Object() {id, img, ls})
+                ls.Invoke(New SetItemImageCallback(AddressOf SetItemImageSafe), New Object() {id, img, ls})
             Else
                 If id = 0 Then ls.SuspendLayout()
                 If id = ls.Items.Count - 1 Then ls.ResumeLayout()

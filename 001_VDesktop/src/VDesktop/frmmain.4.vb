@@ -66,14 +66,14 @@ Partial Public Class frmmain
             Exit Sub
         End Try
 
-        Dim pathhas As String = AppState.DefaultDataPath & "\VDesktop\tblData.dat"
+        Dim dataFile As String = AppState.DefaultDataPath & "\VDesktop\tblData.dat"
 
-        If File.Exists(pathhas) Then
+        If File.Exists(dataFile) Then
             Dim curr As FileInfo
 
-            curr = New FileInfo(pathhas)
+            curr = New FileInfo(dataFile)
             ' Drops tblData.dat when it has not been accessed for over a month. This runs before
-            ' the Loadhashobj call below, which is given the same file name.
+            ' the LoadHashtable call below, which is given the same file name.
             If curr.LastAccessTime < Date.Now.AddMonths(-1) Then
                 curr.Delete()
             End If
@@ -220,7 +220,7 @@ Partial Public Class frmmain
         ListBox1.AllowDrop = True
         AddHandler SystemEvents.PowerModeChanged, AddressOf OnPowerModeChanged
 
-        Loadhashobj("tblData.dat", AppState.VideoPositions)
+        LoadHashtable("tblData.dat", AppState.VideoPositions)
 
         If AppState.OSName = "" Then
             ' Any system whose name lacks "windows 7" is grouped as "WIN 8, 10". This check runs
@@ -266,10 +266,10 @@ Partial Public Class frmmain
 
         Dim main = New MoveFormWithoutBorder(Me.FormSkin1, Me)
 
-        Dim tabEffect As ContextMenu = New ContextMenu()
-        tabEffect.MenuItems.Add("Delete")
-        Me.ListBox1.ContextMenu = tabEffect
-        AddHandler tabEffect.MenuItems(0).Click, AddressOf DeleteSelectedVideo
+        Dim listMenu As ContextMenu = New ContextMenu()
+        listMenu.MenuItems.Add("Delete")
+        Me.ListBox1.ContextMenu = listMenu
+        AddHandler listMenu.MenuItems(0).Click, AddressOf DeleteSelectedVideo
 
         Process.GetCurrentProcess.PriorityBoostEnabled = True
         Process.GetCurrentProcess.PriorityClass = ProcessPriorityClass.Normal
@@ -278,7 +278,7 @@ Partial Public Class frmmain
         AppState.PlayRequested = True
         AppState.PlayAllowed = True
 
-        CType(GetWindowState(Me), System.Windows.Forms.Timer).Enabled = True
+        GetTimer1().Enabled = True
 
         Timer1.Start()
     End Sub
@@ -312,7 +312,7 @@ Partial Public Class frmmain
 
             ' When the playing item is the one being deleted, the player is switched to
             ' filenotfound.wmv before the file is deleted.
-            Me.VideoPlayer.ChangeVideo2(oldwallpaper)
+            Me.VideoPlayer.ChangeVideo(oldwallpaper)
         End If
 
         video = Me.ListBox1.Items(Me.ListBox1.SelectedIndex)
@@ -324,7 +324,7 @@ Partial Public Class frmmain
 
             Exit Sub
         End Try
-        If CleanupThread.IsAlive = False Then
+        If ThumbnailThread.IsAlive = False Then
             RefreshVideoList()
         End If
 
@@ -353,7 +353,7 @@ Partial Public Class frmmain
 
                 AppState.PlayAllowed = True
 
-                VideoPlayer.ChangeVideo2(AppState.PathVideo)
+                VideoPlayer.ChangeVideo(AppState.PathVideo)
 
             Case PowerModes.StatusChange
                 Exit Sub

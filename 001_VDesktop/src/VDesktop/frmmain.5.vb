@@ -9,8 +9,7 @@ Partial Public Class frmmain
 
     Private myMemory As clsMemory
     Private Sub LoadThumbnails()
-        Dim extensions As New List(Of String)
-        extensions = New List(Of String)({".mp4", ".wmv"})
+        Dim extensions As New List(Of String)({".mp4", ".wmv"})
         Dim files = From f In Directory.GetFiles(Application.StartupPath, "*.*", SearchOption.TopDirectoryOnly)
                     Where extensions.Any(Function(x) f.EndsWith(x))
         Dim index As Int16 = 0
@@ -26,7 +25,7 @@ Partial Public Class frmmain
             End Try
             ' The index is taken to match the item's position in the list, because
             ' RefreshVideoList added the items by enumerating the same query in order.
-            PictureBoxSetImageSafe(index, thumb, ListBox1)
+            SetItemImageSafe(index, thumb, ListBox1)
             index += 1
         Next item
     End Sub
@@ -42,7 +41,7 @@ Partial Public Class frmmain
         If HasFileListChanged() Then
             ' Refreshes only when no thumbnail thread is running, because RefreshVideoList clears
             ' the list and starts a new thread.
-            If CleanupThread Is Nothing OrElse Not CleanupThread.IsAlive Then
+            If ThumbnailThread Is Nothing OrElse Not ThumbnailThread.IsAlive Then
                 RefreshVideoList()
             End If
         End If
@@ -51,9 +50,9 @@ Partial Public Class frmmain
         AppGlobals.AppState.IsClosing = True
 
         Try
-            ' CleanupThread stays Nothing until the list has been refreshed once; the empty Catch
+            ' ThumbnailThread stays Nothing until the list has been refreshed once; the empty Catch
             ' covers that case.
-            If CleanupThread.IsAlive Then CleanupThread.Abort()
+            If ThumbnailThread.IsAlive Then ThumbnailThread.Abort()
         Catch
         End Try
 
@@ -115,7 +114,7 @@ Partial Public Class frmmain
         ' second MediaDesktop.
         If Not Application.OpenForms.OfType(Of MediaDesktop).Any Then
             GetTimer1().Stop()
-            CType(GetWindowState(Me), Timer).Enabled = False
+            GetTimer1().Enabled = False
 
             VideoPlayer = New MediaDesktop()
             ' Only the first player created after an automatic start is tagged as autostart.
@@ -130,16 +129,16 @@ Partial Public Class frmmain
 #Disable Warning IDE1006 ' Estilos de nombres
     Private Sub OnVideoSelected(sender As System.Object, e As System.EventArgs) Handles ListBox1.DoubleClick
 #Enable Warning IDE1006 ' Estilos de nombres
-        Dim vic As VideoItem
+        Dim video As VideoItem
         If ListBox1.SelectedIndex = -1 Then Return
-        vic = CType(ListBox1.Items(ListBox1.SelectedIndex), VideoItem)
-        Dim strevo As String = Application.StartupPath + "\" + vic.Name + "." + vic.typefile
+        video = CType(ListBox1.Items(ListBox1.SelectedIndex), VideoItem)
+        Dim videoPath As String = Application.StartupPath + "\" + video.Name + "." + video.typefile
         If Not Application.OpenForms.OfType(Of MediaDesktop).Any Then
             My.Settings.IndexItemSelected = ListBox1.SelectedIndex
-            My.Settings.URLVIDEO = strevo
+            My.Settings.URLVIDEO = videoPath
             My.Settings.Save()
 
-            AppGlobals.AppState.NextVideoUrl = strevo
+            AppGlobals.AppState.NextVideoUrl = videoPath
             GetTimer1().Enabled = True
 
             GetTimer1().Start()
@@ -148,28 +147,27 @@ Partial Public Class frmmain
             My.MySettings.Default.IndexItemSelected = ListBox1.SelectedIndex
             My.MySettings.Default.Save()
 
-            VideoPlayer.ChangeVideo2(strevo)
+            VideoPlayer.ChangeVideo(videoPath)
         End If
 
     End Sub
     Private Sub HandleLoad(sender As System.Object, e As System.EventArgs)
         Me.Hide()
-        If Not _isHighPriority Then
+        If Not _isDocked Then
             SaveWindowLayout()
             PositionAtBottomRight()
         End If
 
         If Application.OpenForms.OfType(Of MediaDesktop).Any Then
             ' RunWorkerAsync throws if the worker is already busy.
-            If Not VideoPlayer.GetBackgroundWorker1().IsBusy Then
-                VideoPlayer.GetBackgroundWorker1().RunWorkerAsync()
+            If Not VideoPlayer.BackgroundWorker1.IsBusy Then
+                VideoPlayer.BackgroundWorker1.RunWorkerAsync()
             End If
         End If
     End Sub
     Private Function HasFileListChanged() As Boolean
         Dim index As Int16 = 0
-        Dim extensions As New List(Of String)
-        extensions = New List(Of String)({".mp4", ".wmv"})
+        Dim extensions As New List(Of String)({".mp4", ".wmv"})
         Dim listnew = From f In Directory.GetFiles(Application.StartupPath, "*.*", SearchOption.TopDirectoryOnly)
                       Where extensions.Any(Function(x) f.EndsWith(x))
         For Each item In listnew
@@ -206,7 +204,7 @@ Partial Public Class frmmain
     Private Sub HandleVisibleChanged(sender As Object, e As EventArgs)
         If Me.Visible Then
             AppGlobals.AppState.TrackbarShown = chkShowTrackbar.IsChecked()
-            If _isHighPriority Then
+            If _isDocked Then
                 GetDetectMouseTimer().Start()
             End If
         Else
@@ -234,7 +232,7 @@ Partial Public Class frmmain
         fstream.Close()
     End Sub
 #Disable Warning IDE1006 ' Estilos de nombres
-    Public Sub Loadhashobj(filename As String, ByRef obj As Hashtable)
+    Public Sub LoadHashtable(filename As String, ByRef obj As Hashtable)
 #Enable Warning IDE1006 ' Estilos de nombres
         Dim c As String = String.Concat(AppGlobals.AppState.DefaultDataPath, "\VDesktop\", filename)
         Dim fstream As IO.FileStream
@@ -258,8 +256,7 @@ Partial Public Class frmmain
 
     Private Sub RefreshVideoList()
         ListBox1.Items.Clear()
-        Dim extensions As New List(Of String)
-        extensions = New List(Of String)({".mp4", ".wmv"})
+        Dim extensions As New List(Of String)({".mp4", ".wmv"})
         Dim Folder As String
         Folder = Application.StartupPath
         Dim files = From f In Directory.GetFiles(Folder, "*.*", SearchOption.TopDirectoryOnly)
@@ -275,8 +272,8 @@ Partial Public Class frmmain
             ' OnVideoSelected rebuilds the full path from Name, a dot and this value.
             Me.ListBox1.Items.Add(New VideoItem(file, _defaultThumbnail, Mid(IO.Path.GetExtension(item), 2)))
         Next item
-        CleanupThread = New Threading.Thread(AddressOf LoadThumbnails)
-        CleanupThread.Start()
+        ThumbnailThread = New Threading.Thread(AddressOf LoadThumbnails)
+        ThumbnailThread.Start()
 
     End Sub
     Private Function LoadIcon(ByVal icono As String) As Icon

@@ -78,7 +78,7 @@ Partial Public Class frmmain
         AppGlobals.AppState.Translations.Add("titlewndrecorder", "Alax.Info Media Foundation Desktop Recorder (32-bit) // 1.0.0.33")
     End Sub
 
-    Private Sub OnLanguageApplied(ByVal e As Object, ByVal s As EventArgs)
+    Private Sub OnLanguageApplied(ByVal sender As Object, ByVal e As EventArgs)
         ' Tag holds the index of the language in use. If the selection still matches it, nothing
         ' happens.
         If cbolanguage.SelectedIndex <> Val(cbolanguage.Tag) Then
@@ -105,29 +105,29 @@ Partial Public Class frmmain
         End If
     End Sub
 
-    Private Sub OnDigitsKeyPress(ByVal e As Object, ByVal s As KeyPressEventArgs) Handles TextBox1.KeyPress, txtBitratevideo.KeyPress
+    Private Sub OnDigitsKeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles TextBox1.KeyPress, txtBitratevideo.KeyPress
         ' Only Backspace (8) and the digits '0' to '9' (48 to 57) are let through.
-        If Asc(s.KeyChar) <> 8 Then
-            If Asc(s.KeyChar) < 48 Or Asc(s.KeyChar) > 57 Then
-                s.Handled = True
+        If Asc(e.KeyChar) <> 8 Then
+            If Asc(e.KeyChar) < 48 Or Asc(e.KeyChar) > 57 Then
+                e.Handled = True
             End If
         End If
     End Sub
 
-    Private Sub OnIdleSecondsChanged(ByVal e As Object, ByVal s As EventArgs)
+    Private Sub OnIdleSecondsChanged(ByVal sender As Object, ByVal e As EventArgs)
         ' Val returns 0 for empty or non-numeric text, so clearing the box sets IdleSeconds to 0
         ' until the minimum check runs.
         AppGlobals.AppState.IdleSeconds = CInt(Val(TextBox1.Text))
     End Sub
 
-    Private Sub EnforceMinimumInterval(ByVal e As Object, ByVal s As EventArgs) Handles TextBox1.MouseLeave
+    Private Sub EnforceMinimumInterval(ByVal sender As Object, ByVal e As EventArgs) Handles TextBox1.MouseLeave
         ' When the mouse leaves, any value below 6, including an empty box, is raised to 6.
         If Val(TextBox1.Text) < 6 Then
             TextBox1.Text = 6
         End If
     End Sub
 
-    Private Sub RestoreSelectedItem(ByVal e As Object, ByVal s As EventArgs)
+    Private Sub RestoreSelectedItem(ByVal sender As Object, ByVal e As EventArgs)
         ' -1 means nothing was selected. The saved index must also be in range: with 3 items, only
         ' 0 to 2 are restored.
         If My.Settings.IndexItemSelected <> -1 And My.Settings.IndexItemSelected <= ListBox1.Items.Count - 1 Then
@@ -140,9 +140,9 @@ Partial Public Class frmmain
     ''' skipped. A name already in the startup folder is skipped before copying, so a video is never
     ''' listed twice.
     ''' </summary>
-    Private Sub OnFilesDropped(ByVal e As Object, ByVal s As DragEventArgs) Handles ListBox1.DragDrop
+    Private Sub OnFilesDropped(ByVal sender As Object, ByVal e As DragEventArgs) Handles ListBox1.DragDrop
         Dim vd() As String
-        vd = s.Data.GetData(DataFormats.FileDrop)
+        vd = e.Data.GetData(DataFormats.FileDrop)
         For i As Integer = 0 To vd.Length - 1
             Dim _tempfile As String = vd(i)
             Dim attr As FileAttributes = File.GetAttributes(_tempfile)
@@ -176,14 +176,14 @@ Partial Public Class frmmain
         Next
     End Sub
 
-    Private Sub OnFilesDragEnter(ByVal e As Object, ByVal s As DragEventArgs) Handles ListBox1.DragEnter
-        If s.Data.GetDataPresent(DataFormats.FileDrop) Then
-            s.Effect = DragDropEffects.Copy
+    Private Sub OnFilesDragEnter(ByVal sender As Object, ByVal e As DragEventArgs) Handles ListBox1.DragEnter
+        If e.Data.GetDataPresent(DataFormats.FileDrop) Then
+            e.Effect = DragDropEffects.Copy
         End If
     End Sub
 
 
-    Private Sub OnSlideshowTimeChanged(ByVal e As Object, ByVal s As EventArgs) Handles cbotimeplayshow.SelectedIndexChanged
+    Private Sub OnSlideshowTimeChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cbotimeplayshow.SelectedIndexChanged
         ' The setting stores the combo index, not the seconds.
         My.Settings.timeslideshow = cbotimeplayshow.SelectedIndex
         ' Index to seconds: 0=30, 1=45, 2=60, 3=90, 4=120. Any other index keeps the previous
@@ -206,25 +206,25 @@ Partial Public Class frmmain
         End Select
     End Sub
 
-    Private Sub OnPlayClicked(ByVal e As Object, ByVal s As EventArgs) Handles CoolTrackBar1.Scroll
-        ' _isLoaded is set on mouse-down. The first Scroll after that calls
+    Private Sub OnTrackbarScroll(ByVal sender As Object, ByVal e As EventArgs) Handles CoolTrackBar1.Scroll
+        ' _pausePending is set on mouse-down. The first Scroll after that calls
         ' PlayPausetoggleVideo(True) once, and clearing the flag stops later Scroll events from
         ' repeating it.
-        _isDraggingIcon = True
-        If _isLoaded Then
+        _valueMoved = True
+        If _pausePending Then
             ' These actions run only if a control named "mplayer" exists somewhere inside
             ' VideoPlayer, nested children included.
             If VideoPlayer.Controls.Find("mplayer", True).Length > 0 Then
                 VideoPlayer.PlayPausetoggleVideo(True)
             End If
-            _isLoaded = False
+            _pausePending = False
         End If
     End Sub
 
-    Private Sub OnTrackbarMouseUp(ByVal e As Object, ByVal s As MouseEventArgs) Handles CoolTrackBar1.MouseUp
+    Private Sub OnTrackbarMouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles CoolTrackBar1.MouseUp
         ' A seek needs both a mouse-down and a Scroll before this mouse-up, so a plain click on
         ' the trackbar does not seek.
-        If _isDraggingIcon = True And _isHoveringIcon = True Then
+        If _valueMoved = True And _isPressed = True Then
             If VideoPlayer.Controls.Find("mplayer", True).Length > 0 Then
                 ' Integer division turns the trackbar value into seconds, e.g. 12750 becomes 12.
                 VideoPlayer.setPositionVideo(CoolTrackBar1.Value \ 1000)
@@ -233,24 +233,24 @@ Partial Public Class frmmain
             End If
         End If
         ' Both flags are cleared on every mouse-up, so each drag starts fresh.
-        _isHoveringIcon = False
-        _isDraggingIcon = False
+        _isPressed = False
+        _valueMoved = False
     End Sub
 
-    Private Sub OnTrackbarMouseDown(ByVal e As Object, ByVal s As MouseEventArgs) Handles CoolTrackBar1.MouseDown
-        _isHoveringIcon = True
-        _isLoaded = True
+    Private Sub OnTrackbarMouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles CoolTrackBar1.MouseDown
+        _isPressed = True
+        _pausePending = True
     End Sub
 
 
-    Private Sub OnPauseRequested(ByVal e As Object, ByVal s As EventArgs) Handles picPlayPause.Click
+    Private Sub OnPlayPauseClick(ByVal sender As Object, ByVal e As EventArgs) Handles picPlayPause.Click
         If VideoPlayer.Controls.Find("mplayer", True).Length > 0 Then
             VideoPlayer.PlayPausetoggleVideo(False)
         End If
     End Sub
 
 
-    Private Sub OnSoundToggled(ByVal e As Object, ByVal s As EventArgs)
+    Private Sub OnSoundToggled(ByVal sender As Object, ByVal e As EventArgs)
         If VideoPlayer.Controls.Find("mplayer", True).Length > 0 Then
             ' The icon is chosen from the state before the flip: image 2 when currently muted,
             ' image 3 otherwise.
@@ -268,7 +268,7 @@ Partial Public Class frmmain
         End If
     End Sub
 
-    Private Sub OnHomepageClicked(ByVal e As Object, ByVal s As EventArgs)
+    Private Sub OnHomepageClicked(ByVal sender As Object, ByVal e As EventArgs)
         System.Diagnostics.Process.Start("http://www.product-home.example/")
     End Sub
 End Class

@@ -4,7 +4,7 @@ Namespace VDesktop
 Partial Public Class frmmain
     Inherits System.Windows.Forms.Form
 
-    Private Sub AnimateControlBox(sender As Object, e As EventArgs) Handles btnAddNew.Click
+    Private Sub ShowAddNewPanel(sender As Object, e As EventArgs) Handles btnAddNew.Click
         If Application.OpenForms.OfType(Of frmAbout).Any Then
             frmAbout.Close()
         End If
@@ -58,8 +58,8 @@ Partial Public Class frmmain
             frmenterkey.Close()
         End If
 
-        ' _isMuted is set after the first visit, so these checkbox fonts are assigned only once.
-        If _isMuted = False Then
+        ' The checkbox fonts are assigned on the first visit only.
+        If _settingFontsInitialized = False Then
             f = New Font(AppState.iconfont.Font, 10)
             chkautohide.Font = f
             chkautoplay.Font = f
@@ -71,7 +71,7 @@ Partial Public Class frmmain
         End If
 
 
-        _isMuted = True
+        _settingFontsInitialized = True
         GroupPlayList.Visible = False
         GroupAddNew.Visible = False
         GroupSetting.Left = 175
@@ -129,10 +129,10 @@ Partial Public Class frmmain
             GroupControlBox.Location = CType(GroupControlBox.Tag, Point)
         End If
 
-        ' The list is rebuilt only when the files changed and CleanupThread is not running, so a
-        ' cleanup in progress is never overlapped.
+        ' The list is rebuilt only when the files changed and ThumbnailThread is not running, so
+        ' thumbnails still being loaded are never overlapped.
         If HasFileListChanged() Then
-            If CleanupThread Is Nothing OrElse Not CleanupThread.IsAlive Then
+            If ThumbnailThread Is Nothing OrElse Not ThumbnailThread.IsAlive Then
                 RefreshVideoList()
             End If
         End If
@@ -270,7 +270,7 @@ Partial Public Class frmmain
     ''' settings file is not written on every step.
     ''' </summary>
     Private Sub ApplyIconOpacity(sender As Object)
-        _isDraggingIcon = True
+        _valueMoved = True
         AppState.ValueTransparentIcon = FlatTrackBar1.Value
         If AppState.iconObject IsNot Nothing AndAlso chkTransparentIcon.Checked Then
             AppState.iconObject.SetTransparentIcon(AppState.ValueTransparentIcon, False)
@@ -280,19 +280,19 @@ Partial Public Class frmmain
     Private Sub OnIconMouseUp(sender As Object, e As MouseEventArgs) Handles FlatTrackBar1.MouseUp
         ' The value is saved only when a press on the trackbar was followed by a value change.
         ' Both flags are cleared on every release.
-        If _isDraggingIcon And _isHoveringIcon Then
+        If _valueMoved And _isPressed Then
             My.Settings.ValueTransparentIcon = AppState.ValueTransparentIcon
             My.Settings.Save()
         End If
-        _isHoveringIcon = False
-        _isDraggingIcon = False
+        _isPressed = False
+        _valueMoved = False
     End Sub
 
     ''' <summary>
-    ''' This handles MouseDown, not mouse movement. It marks that the press began on the trackbar.
+    ''' Marks that the press began on the slider.
     ''' </summary>
-    Private Sub OnIconMouseMove(sender As Object, e As MouseEventArgs) Handles FlatTrackBar1.MouseDown
-        _isHoveringIcon = True
+    Private Sub OnIconMouseDown(sender As Object, e As MouseEventArgs) Handles FlatTrackBar1.MouseDown
+        _isPressed = True
     End Sub
 
     Private Sub ShowTooltip(sender As Object, e As EventArgs)

@@ -23,47 +23,47 @@ Partial Public Class frmmain
     End Sub
 
     Private Sub OnDrawVideoItem(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DrawItemEventArgs)
-        Dim TITLE As VideoItem
-        Dim fontForeB As System.Drawing.Brush
-        Dim totallocaltitle As Single
-        Dim titlestartdrawing As Single
-        Dim titlestartdrawingleft As Single
-        Dim titleheight As Single
+        Dim item As VideoItem
+        Dim textBrush As System.Drawing.Brush
+        Dim itemLeft As Single
+        Dim textTop As Single
+        Dim textWidth As Single
+        Dim textHeight As Single
         If e.Index >= 0 Then
-            TITLE = CType(TryCast(sender, ListBox).Items.Item(e.Index), VideoItem)
-            If TITLE.Picture IsNot Nothing Then
+            item = CType(TryCast(sender, ListBox).Items.Item(e.Index), VideoItem)
+            If item.Picture IsNot Nothing Then
                 e.DrawBackground()
 
                 ' Scales the thumbnail to 100 pixels high, keeping its aspect ratio: a 200x150
                 ' picture draws 133x100.
-                Dim ScaleToHeight As Single = 100.0F / TITLE.Picture.Height
-                Dim rect As New RectangleF(0, 0, TITLE.Picture.Width, TITLE.Picture.Height)
+                Dim ScaleToHeight As Single = 100.0F / item.Picture.Height
+                Dim rect As New RectangleF(0, 0, item.Picture.Width, item.Picture.Height)
 
-                Dim wid As Single = ScaleToHeight * TITLE.Picture.Width
+                Dim wid As Single = ScaleToHeight * item.Picture.Width
                 Dim dest As New RectangleF(e.Bounds.Left + 5, e.Bounds.Top + 5, wid, 100)
-                e.Graphics.DrawImage(TITLE.Picture, dest, rect, GraphicsUnit.Pixel)
+                e.Graphics.DrawImage(item.Picture, dest, rect, GraphicsUnit.Pixel)
 
                 If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
-                    fontForeB = SystemBrushes.HighlightText
+                    textBrush = SystemBrushes.HighlightText
                 Else
-                    fontForeB = New SolidBrush(e.ForeColor)
+                    textBrush = New SolidBrush(e.ForeColor)
                 End If
 
-                totallocaltitle = e.Bounds.Left
-                titlestartdrawing = e.Bounds.Top + 5
-                titlestartdrawingleft = e.Bounds.Right - 5 - totallocaltitle
-                titleheight = e.Bounds.Bottom - 5 - titlestartdrawing
+                itemLeft = e.Bounds.Left
+                textTop = e.Bounds.Top + 5
+                textWidth = e.Bounds.Right - 5 - itemLeft
+                textHeight = e.Bounds.Bottom - 5 - textTop
                 ' The text always starts at x = 200, to the right of the thumbnail.
-                Dim textrect As New RectangleF(200, titlestartdrawing + 10, titlestartdrawingleft, titleheight)
+                Dim textrect As New RectangleF(200, textTop + 10, textWidth, textHeight)
 
                 e.Graphics.TextRenderingHint = System.Drawing.Text.TextRenderingHint.AntiAliasGridFit
 
-                Dim strrr As String = TITLE.Name + vbLf + TITLE.typefile
+                Dim text As String = item.Name + vbLf + item.typefile
                 Using itemFont As New Font(CustomFont.Font, 10)
-                    e.Graphics.DrawString(strrr, itemFont, fontForeB, textrect)
+                    e.Graphics.DrawString(text, itemFont, textBrush, textrect)
                 End Using
                 ' Only the brush made for an unselected item is this method's to release.
-                If (e.State And DrawItemState.Selected) <> DrawItemState.Selected Then fontForeB.Dispose()
+                If (e.State And DrawItemState.Selected) <> DrawItemState.Selected Then textBrush.Dispose()
                 e.DrawFocusRectangle()
             End If
         End If
@@ -91,29 +91,29 @@ Partial Public Class frmmain
     End Sub
 
     Private Sub SaveWindowLayout()
-        Dim ismax As Boolean
+        Dim wasVisible As Boolean
         ' Only the first call records the compact layout; later calls would otherwise overwrite it
-        ' with the full-height values that RestoreWindowLayout reads back.
-        If Not RegistryStartup.ContainsKey("Me.height") Then
-            RegistryStartup.Add("Me.height", Me.Height)
-            RegistryStartup.Add("Me.width", Me.Width)
-            RegistryStartup.Add("GroupPlayList.top", GroupPlayList.Top)
-            RegistryStartup.Add("GroupPlayList.left", GroupPlayList.Left)
-            RegistryStartup.Add("GroupPlayList.height", GroupPlayList.Height)
-            RegistryStartup.Add("GroupPlayList.width", GroupPlayList.Width)
-            RegistryStartup.Add("ListBox1.width", ListBox1.Width)
-            RegistryStartup.Add("ListBox1.height", ListBox1.Height)
-            RegistryStartup.Add("PTrackBar.top", PTrackBar.Top)
-            RegistryStartup.Add("lblline.top", lblline.Top)
-            RegistryStartup.Add("lblresolution.top", lblresolution.Top)
-            RegistryStartup.Add("GroupControlBox.left", GroupControlBox.Left)
+        ' with the full-height values that ToggleWindowLayout reads back.
+        If Not CompactLayout.ContainsKey("Me.height") Then
+            CompactLayout.Add("Me.height", Me.Height)
+            CompactLayout.Add("Me.width", Me.Width)
+            CompactLayout.Add("GroupPlayList.top", GroupPlayList.Top)
+            CompactLayout.Add("GroupPlayList.left", GroupPlayList.Left)
+            CompactLayout.Add("GroupPlayList.height", GroupPlayList.Height)
+            CompactLayout.Add("GroupPlayList.width", GroupPlayList.Width)
+            CompactLayout.Add("ListBox1.width", ListBox1.Width)
+            CompactLayout.Add("ListBox1.height", ListBox1.Height)
+            CompactLayout.Add("PTrackBar.top", PTrackBar.Top)
+            CompactLayout.Add("lblline.top", lblline.Top)
+            CompactLayout.Add("lblresolution.top", lblresolution.Top)
+            CompactLayout.Add("GroupControlBox.left", GroupControlBox.Left)
         End If
 
         ' Hides the form during the resize so the changes are not shown one by one, and shows it
         ' again only if it was visible before.
         If Me.Visible Then
             Me.Visible = False
-            ismax = True
+            wasVisible = True
         End If
         Me.SuspendLayout()
 
@@ -132,36 +132,36 @@ Partial Public Class frmmain
         lblresolution.Top = PTrackBar.Top - 14
         GroupControlBox.Left = GroupPlayList.Width - GroupControlBox.Width
         GroupControlBox.BringToFront()
-        ' RestoreWindowLayout and OnHideClick read this flag to tell that the full-height layout
+        ' ToggleWindowLayout and OnHideClick read this flag to tell that the full-height layout
         ' is active.
-        _isHighPriority = True
+        _isDocked = True
         Me.ResumeLayout()
-        If ismax Then
+        If wasVisible Then
             Me.Visible = True
         End If
     End Sub
 
-    Private Sub RestoreWindowLayout(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblMaximum.Click
-        ' Acts as a toggle: restore the saved compact layout if the full-height one is active,
-        ' otherwise switch to full height.
-        If _isHighPriority Then
+    Private Sub ToggleWindowLayout(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblMaximum.Click
+        ' Restores the saved compact layout if the full-height one is active, otherwise switches to
+        ' full height.
+        If _isDocked Then
             tmrdetectposmouse.Stop()
-            If RegistryStartup.ContainsKey("Me.height") Then
+            If CompactLayout.ContainsKey("Me.height") Then
                 Me.Visible = False
                 Me.SuspendLayout()
-                Me.Height = CInt(RegistryStartup("Me.height"))
-                Me.Width = CInt(RegistryStartup("Me.width"))
-                GroupPlayList.Top = CInt(RegistryStartup("GroupPlayList.top"))
-                GroupPlayList.Left = CInt(RegistryStartup("GroupPlayList.left"))
-                GroupPlayList.Height = CInt(RegistryStartup("GroupPlayList.height"))
-                ListBox1.Height = CInt(RegistryStartup("ListBox1.height"))
+                Me.Height = CInt(CompactLayout("Me.height"))
+                Me.Width = CInt(CompactLayout("Me.width"))
+                GroupPlayList.Top = CInt(CompactLayout("GroupPlayList.top"))
+                GroupPlayList.Left = CInt(CompactLayout("GroupPlayList.left"))
+                GroupPlayList.Height = CInt(CompactLayout("GroupPlayList.height"))
+                ListBox1.Height = CInt(CompactLayout("ListBox1.height"))
 
-                PTrackBar.Top = CInt(RegistryStartup("PTrackBar.top"))
-                lblline.Top = CInt(RegistryStartup("lblline.top"))
-                lblresolution.Top = CInt(RegistryStartup("lblresolution.top"))
-                GroupControlBox.Left = CInt(RegistryStartup("GroupControlBox.left"))
+                PTrackBar.Top = CInt(CompactLayout("PTrackBar.top"))
+                lblline.Top = CInt(CompactLayout("lblline.top"))
+                lblresolution.Top = CInt(CompactLayout("lblresolution.top"))
+                GroupControlBox.Left = CInt(CompactLayout("GroupControlBox.left"))
                 GroupControlBox.BringToFront()
-                _isHighPriority = False
+                _isDocked = False
 
                 ChangeTheme(Me, Nothing)
                 Me.ResumeLayout()
@@ -192,9 +192,9 @@ Partial Public Class frmmain
                         If _hoverTicks >= 5 Then
                             _hoverTicks = 0
                             If HasFileListChanged() Then
-                                ' Skips the refresh while the cleanup thread is still running.
-                                If CleanupThread IsNot Nothing Then
-                                    If CleanupThread.IsAlive Then
+                                ' Skips the refresh while the thumbnail thread is still running.
+                                If ThumbnailThread IsNot Nothing Then
+                                    If ThumbnailThread.IsAlive Then
                                         Exit Sub
                                     End If
                                 End If
@@ -222,7 +222,7 @@ Partial Public Class frmmain
 
     Private Sub OnHideClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Me.Hide()
-        If Not _isHighPriority Then
+        If Not _isDocked Then
             SaveWindowLayout()
             PositionAtBottomRight()
         End If
@@ -238,7 +238,7 @@ Partial Public Class frmmain
         Me.Close()
     End Sub
 
-    Private Sub OnFormLoad(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnFormShown(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ' An "autostart" launch starts hidden in the docked layout; the tag is cleared so this
         ' happens once.
         If Me.Tag = "autostart" Then

@@ -70,11 +70,11 @@ Partial Public Class frmmain
         AddHandler DirectCast(target, ComboBox).DropDownClosed, DirectCast(value, EventHandler)
     End Sub
 
-    Friend Shared Sub SetPlaybackMode(target As Object, value As Object)
+    Friend Shared Sub SetCheckedChangedHandler(target As Object, value As Object)
         DirectCast(target, CheckBoxControl).SetCheckedChangedHandler(DirectCast(value, CheckBoxControl.CheckedChangedHandler))
     End Sub
 
-    Friend Shared Sub ApplyPlaybackMode(target As Object, value As Object)
+    Friend Shared Sub ApplyCheckedChangedHandler(target As Object, value As Object)
         DirectCast(target, CheckBoxControl).ApplyCheckedChangedHandler(DirectCast(value, CheckBoxControl.CheckedChangedHandler))
     End Sub
 
@@ -138,7 +138,7 @@ Partial Public Class frmmain
         Return DirectCast(target, My.MySettings).AutoPlayVideo
     End Function
 
-    Friend Shared Function IsPlaybackActive(target As Object) As Boolean
+    Friend Shared Function IsCheckBoxChecked(target As Object) As Boolean
         Return DirectCast(target, CheckBoxControl).IsChecked()
     End Function
 
@@ -183,7 +183,7 @@ Partial Public Class frmmain
         Return StrComp(DirectCast(left, String), DirectCast(right, String), If(textCompare, CompareMethod.Text, CompareMethod.Binary))
     End Function
 
-    Friend Shared Sub ShowBalloonTip2(target As Object, timeout As Integer)
+    Friend Shared Sub ShowBalloonTip(target As Object, timeout As Integer)
         ' Timeout is in milliseconds. NotifyIcon throws if BalloonTipText is empty or the timeout
         ' is negative.
         DirectCast(target, NotifyIcon).ShowBalloonTip(timeout)
@@ -196,11 +196,6 @@ Partial Public Class frmmain
     Friend Shared Sub SetIndexItemSelected(target As Object, Value As Integer)
         DirectCast(target, My.MySettings).IndexItemSelected = Value
     End Sub
-
-    Friend Shared Function GetWindowState(target As Object) As Object
-        ' This returns whatever GetTimer1 returns; nothing here reads the form's WindowState.
-        Return DirectCast(target, frmmain).GetTimer1()
-    End Function
 
     Friend Shared Sub StartTimer(target As Object)
         DirectCast(target, System.Windows.Forms.Timer).Start()
@@ -321,7 +316,7 @@ Partial Public Class frmmain
         Return Color.Sienna
     End Function
 
-    Friend Shared Function GetWindowRegistryInstance() As Object
+    Friend Shared Function GetMyForms() As Object
         Return My.Forms
     End Function
 
