@@ -48,16 +48,16 @@ namespace MyNamespace
       {
         ServiceController serviceController = new ServiceController();
         serviceController.ServiceName = WindowsServiceConfiguration.SERVICE_NAME;
-        string str = serviceController.Status.ToString();
+        string status = serviceController.Status.ToString();
         // A service in any state other than Running is left as it is.
-        if (str != "Running")
+        if (status != "Running")
           return;
         serviceController.Stop();
         // Polls until Stopped, so the uninstall below only runs after the service has stopped.
-        while (str != "Stopped")
+        while (status != "Stopped")
         {
           serviceController.Refresh();
-          str = serviceController.Status.ToString();
+          status = serviceController.Status.ToString();
         }
       }
       catch (Exception ex)
@@ -69,11 +69,11 @@ namespace MyNamespace
     [MethodImpl(MethodImplOptions.NoInlining)]
     private static int InstallService(bool install)
     {
-      string[] strArray;
+      string[] installArgs;
       if (install)
       {
         Console.WriteLine();
-        strArray = new string[2]
+        installArgs = new string[2]
         {
           "/LogFile=",
           Program.ASM.Location
@@ -81,7 +81,7 @@ namespace MyNamespace
       }
       else
       {
-        strArray = new string[3]
+        installArgs = new string[3]
         {
           "/u",
           "/LogFile=",
@@ -91,7 +91,7 @@ namespace MyNamespace
       }
       try
       {
-        ManagedInstallerClass.InstallHelper(strArray);
+        ManagedInstallerClass.InstallHelper(installArgs);
         return 0;
       }
       catch (Exception ex)

@@ -12,7 +12,7 @@ namespace MyNamespace {
     public partial class WindowsService : ServiceBase {
 
         private bool serviceDown = false;
-        private bool restartExplore = false;
+        private bool launchPending = false;
         private readonly object launchLock = new object();
         public WindowsService () {
             InitializeComponent();
@@ -27,8 +27,8 @@ namespace MyNamespace {
                     // Skipped while a launch is pending; that worker will still launch once for
                     // whichever session it reaches. The flag is checked and set under the lock.
                     lock (launchLock) {
-                        if(!restartExplore) {
-                            restartExplore = true;
+                        if(!launchPending) {
+                            launchPending = true;
                             Thread thread = new Thread(WindowsServiceMain);
                             thread.Start();
                         }
@@ -42,7 +42,7 @@ namespace MyNamespace {
         
         protected override void OnStart(String[] args) {
             lock (launchLock) {
-                restartExplore = true;
+                launchPending = true;
             }
             Thread thread = new Thread(WindowsServiceMain);
             thread.Start();
@@ -53,40 +53,40 @@ namespace MyNamespace {
             serviceDown = true;
         }
         
-        private void RestartExplorer () {
-            String explorerPath;
+        private void LaunchVdesktop () {
+            String commandLine;
 
             // A copy of Vdesktop.exe already running counts as done, so nothing is launched, the
             // pending flag is cleared and the retry loop ends.
-            if(checkRestart()) {
-                restartExplore = false;
+            if(IsVdesktopRunning()) {
+                launchPending = false;
                 return;
             }else {
                 // Set while a launch is in progress so that logons arriving meanwhile do not start
                 // a second worker thread.
-                restartExplore = true;
+                launchPending = true;
             }
             try {
                 using (ManagementClass processClass = new ManagementClass("Win32_Process")) {
-                    bool explorerRun = false;
+                    bool explorerRunning = false;
                     // Polls every second until any explorer.exe exists, and leaves early with the flag
                     // cleared if the service is stopping.
-                    while (!explorerRun) {
+                    while (!explorerRunning) {
                         using (ManagementObjectCollection processes = processClass.GetInstances()) {
                             foreach (ManagementObject process in processes) {
                                 using (process) {
                                     if (process["Name"].ToString().Trim().ToLower().Equals("explorer.exe")) {
-                                        explorerRun = true;
+                                        explorerRunning = true;
                                         break;
                                     }
                                 }
                             }
                         }
                         if (serviceDown) {
-                            restartExplore = false;
+                            launchPending = false;
                             return;
                         }
-                        if(!explorerRun) {
+                        if(!explorerRunning) {
                             Thread.Sleep(TimeSpan.FromSeconds(1));
                         }
                     }
@@ -98,41 +98,41 @@ namespace MyNamespace {
             try {
                 // Vdesktop.exe must sit in the same folder as the service executable.
                 String servicePath = Path.GetDirectoryName(Assembly.GetEntryAssembly().Location);
-                explorerPath = servicePath + "\\Vdesktop.exe";
+                commandLine = servicePath + "\\Vdesktop.exe";
                 // If the file is absent nothing is launched, and this still counts as success.
-                if (File.Exists(explorerPath)) {
+                if (File.Exists(commandLine)) {
                     // The autostart argument tells the application it was started by the service.
-                    explorerPath = explorerPath + " autostart";
+                    commandLine = commandLine + " autostart";
                     StringBuilder token;
-                    Win32.Win32API.CreateProcessAsUser(explorerPath, servicePath, "explorer", out token);
+                    Win32.Win32API.CreateProcessAsUser(commandLine, servicePath, "explorer", out token);
                 }
             }
             catch {
                 throw new Win32Exception("error create process as user");
             }
-            restartExplore = false;
+            launchPending = false;
         }
         
         private void WindowsServiceMain () {
-            bool restart;
+            bool launched;
             // Failures are rethrown as Win32Exception and retried after one second; the pending
             // flag stays set across retries.
             do {
                 if (serviceDown) {
-                    restartExplore = false;
+                    launchPending = false;
                     return;
                 }
                 try {
-                    RestartExplorer();
-                    restart = true;
+                    LaunchVdesktop();
+                    launched = true;
                 } catch{
-                    restart = false;
+                    launched = false;
                     Thread.Sleep(TimeSpan.FromSeconds(1));
                 }
-            } while (!restart);
+            } while (!launched);
         }
         
-        private bool checkRestart() {
+        private bool IsVdesktopRunning() {
             try {
                 using (ManagementClass processClass = new ManagementClass("Win32_Process"))
                 using (ManagementObjectCollection processes = processClass.GetInstances()) {

@@ -150,7 +150,7 @@ public class ServiceTests
     {
         string dir = Path.Combine(Path.GetTempPath(), "vdesktopservice-test9-" + Guid.NewGuid().ToString("N"));
         var service = new WindowsService();
-        FieldInfo pending = typeof(WindowsService).GetField("restartExplore", BindingFlags.Instance | BindingFlags.NonPublic);
+        FieldInfo pending = typeof(WindowsService).GetField("launchPending", BindingFlags.Instance | BindingFlags.NonPublic);
         pending.SetValue(service, true);
         try
         {
