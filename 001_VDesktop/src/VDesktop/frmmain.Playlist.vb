@@ -9,7 +9,8 @@ Partial Public Class frmmain
 
     Private myMemory As clsMemory
     Private Sub LoadThumbnails()
-        Dim extensions As New List(Of String)({".mp4", ".wmv"})
+        Dim extensions As New List(Of String)
+        extensions = New List(Of String)({".mp4", ".wmv"})
         Dim files = From f In Directory.GetFiles(Application.StartupPath, "*.*", SearchOption.TopDirectoryOnly)
                     Where extensions.Any(Function(x) f.EndsWith(x))
         Dim index As Int16 = 0
@@ -167,7 +168,8 @@ Partial Public Class frmmain
     End Sub
     Private Function HasFileListChanged() As Boolean
         Dim index As Int16 = 0
-        Dim extensions As New List(Of String)({".mp4", ".wmv"})
+        Dim extensions As New List(Of String)
+        extensions = New List(Of String)({".mp4", ".wmv"})
         Dim listnew = From f In Directory.GetFiles(Application.StartupPath, "*.*", SearchOption.TopDirectoryOnly)
                       Where extensions.Any(Function(x) f.EndsWith(x))
         For Each item In listnew
@@ -256,7 +258,8 @@ Partial Public Class frmmain
 
     Private Sub RefreshVideoList()
         ListBox1.Items.Clear()
-        Dim extensions As New List(Of String)({".mp4", ".wmv"})
+        Dim extensions As New List(Of String)
+        extensions = New List(Of String)({".mp4", ".wmv"})
         Dim Folder As String
         Folder = Application.StartupPath
         Dim files = From f In Directory.GetFiles(Folder, "*.*", SearchOption.TopDirectoryOnly)
