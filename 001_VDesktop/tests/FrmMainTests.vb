@@ -15,7 +15,7 @@ Public Class MainWindowFixture
     End Sub
 End Class
 
-' frmmain's own jobs, through the events its constructor joins. Files go into the program folder,
+' What frmmain does, through the events its constructor joins. Files go into the program folder,
 ' Application.StartupPath, and are removed again.
 Public Class FrmMainTests
     Implements IClassFixture(Of MainWindowFixture)

@@ -2,7 +2,7 @@ Imports System.IO
 Imports AppGlobals
 Imports VDesktop
 
-' The player's jobs through frmmain and MediaDesktop. frmmain is shown (Mono lists only shown forms
+' What the player does, through frmmain and MediaDesktop. frmmain is shown (Mono lists only shown forms
 ' in OpenForms), so Load lists the test's files. Protected On* methods raise the controls' real
 ' events. The video files are not media: the stand-in reports duration 0.
 Public Class PlayerFixture

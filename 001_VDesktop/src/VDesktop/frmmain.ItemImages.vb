@@ -26,6 +26,8 @@ Partial Class frmmain
     End Sub
 #End Region
 
+    Private Delegate Sub SetItemImageCallback(iindex As Short, image1 As Image, lst As ListBox)
+
     Protected Overrides ReadOnly Property CreateParams() As CreateParams
         Get
             Dim _cp As CreateParams = MyBase.CreateParams

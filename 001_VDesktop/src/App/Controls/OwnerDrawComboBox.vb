@@ -151,7 +151,6 @@ Friend Class OwnerDrawComboBox : Inherits ComboBox
         ' the width. For example, a width of 200 puts the button at x 160.
         Dim buttonRect As New Rectangle(W - 40, 0, W, H)
         Dim buttonPath As New GraphicsPath
-        Dim secondPath As New GraphicsPath()
 
         ' A new bitmap the size of the control is made for every paint. It is copied in one step
         ' at the end and then disposed.
@@ -187,7 +186,6 @@ Friend Class OwnerDrawComboBox : Inherits ComboBox
         ' itself stays alive until after the copy.
         RenderResources.PaintBuffer.Surface.Dispose()
         buttonPath.Dispose()
-        secondPath.Dispose()
 
         e.Graphics.InterpolationMode = InterpolationMode.HighQualityBicubic
         e.Graphics.DrawImageUnscaled(RenderResources.PaintBuffer.Canvas, 0, 0)
