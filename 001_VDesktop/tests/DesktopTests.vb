@@ -61,6 +61,8 @@ Public Class DesktopTests
         Assert.True(New DesktopWatch().Check())
         WriteTable("idle 20")
         Assert.False(New DesktopWatch().Check())
+        WriteTable("idle 0")
+        Assert.False(New DesktopWatch().Check())
     End Sub
 
     <Fact>

@@ -129,6 +129,17 @@ Public Class PlayerTests
     End Sub
 
     <Fact>
+    Public Sub TurningTheTrackBarBoxOnWhileShownFillsItAtOnce()
+        Main.chkShowTrackbar.SetChecked(False)
+        AppState.TrackbarShown = False
+        Choose(IndexOf("pt_a"))
+        Main.lbldurationmedia.Text = ""
+        CallHidden(Main.chkShowTrackbar, "OnClick", EventArgs.Empty)
+        Pump(Function() Main.lbldurationmedia.Text <> "", 2)
+        Assert.Equal("0:00 / 0:00", Main.lbldurationmedia.Text)
+    End Sub
+
+    <Fact>
     Public Sub AutoPlayMovesOnAfterThePlayingTimeOnly()
         AppState.AutoPlayVideo = True
         AppState.SlideshowSeconds = 1

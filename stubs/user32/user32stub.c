@@ -248,10 +248,11 @@ int GetLayeredWindowAttributes(intptr_t h, uint32_t *key, uint8_t *alpha, uint32
     return ok;
 }
 
-/* LASTINPUTINFO { cbSize, dwTime }; dwTime counts like Mono's Environment.TickCount */
+/* LASTINPUTINFO { cbSize, dwTime }; dwTime on the clock of Mono's Environment.TickCount
+ * (CLOCK_MONOTONIC_COARSE in ms), so the last input is never ahead of the program's tick count */
 int GetLastInputInfo(uint32_t *info) {
     struct timespec ts;
-    clock_gettime(CLOCK_MONOTONIC, &ts);
+    clock_gettime(CLOCK_MONOTONIC_COARSE, &ts);
     pthread_mutex_lock(&mu);
     load();
     info[1] = (uint32_t)(ts.tv_sec * 1000 + ts.tv_nsec / 1000000 - idle_ms);

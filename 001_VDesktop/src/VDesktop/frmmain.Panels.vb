@@ -238,6 +238,7 @@ Partial Public Class frmmain
         End Select
         My.Settings.Save()
         AppState.showtrackbar = chkShowTrackbar.Checked
+        AppState.TrackbarShown = Me.Visible AndAlso chkShowTrackbar.Checked
         PTrackBar.Visible = chkShowTrackbar.Checked
         lblline.Visible = chkShowTrackbar.Checked
         lblresolution.Visible = chkShowTrackbar.Checked
